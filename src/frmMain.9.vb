@@ -63,7 +63,7 @@ Partial Public Class frmMain
         ' Row 0 of the store grid is its header. Rows marked "S" are selected, and Select All
         ' takes every row.
         For liRow = 1 To mfgStore.LastRow
-            If mfgStore.get_RowData(liRow) = "S" OrElse chkSelectALL.Checked Then
+            If mfgStore.RowData(liRow) = "S" OrElse chkSelectALL.Checked Then
                 llStoreID = mfgStore(liRow, 0)
                 If lsStoreIDList <> "" Then
                     lsStoreIDList &= ","
@@ -96,28 +96,28 @@ Partial Public Class frmMain
             .AddRow()
             .AddRow()
             ' This row is a group caption above the last-year columns that follow it.
-            .set_Item(.LastRow, "LYKPTypeName", "去年同期")
+            .Item(.LastRow, "LYKPTypeName") = "去年同期"
             .AddRow()
-            .set_Item(.LastRow, "KPType", "類別")
-            .set_Item(.LastRow, "KPTypeName", "類別名稱")
-            .set_Item(.LastRow, "SaleQty", "銷售數量")
-            .set_Item(.LastRow, "SaleAmt", "銷售金額")
-            .set_Item(.LastRow, "SaleRate", "銷售佔比")
-            .set_Item(.LastRow, "TQty", "試吃數量")
-            .set_Item(.LastRow, "TAmt", "試吃金額")
-            .set_Item(.LastRow, "TRate", "試吃佔比")
-            .set_Item(.LastRow, "ODQty", "報廢數量")
-            .set_Item(.LastRow, "ODAmt", "報廢金額")
-            .set_Item(.LastRow, "ODRate", "報廢佔比")
-            .set_Item(.LastRow, "LYKPTypeName", "類別名稱")
-            .set_Item(.LastRow, "LYSaleQty", "銷售數量")
-            .set_Item(.LastRow, "LYSaleAmt", "銷售金額")
-            .set_Item(.LastRow, "DiffAmt", "比較差異數")
-            .set_Item(.LastRow, "KEY", "KEY")
-            .set_Item(.LastRow, "Rank", "銷售排行")
+            .Item(.LastRow, "KPType") = "類別"
+            .Item(.LastRow, "KPTypeName") = "類別名稱"
+            .Item(.LastRow, "SaleQty") = "銷售數量"
+            .Item(.LastRow, "SaleAmt") = "銷售金額"
+            .Item(.LastRow, "SaleRate") = "銷售佔比"
+            .Item(.LastRow, "TQty") = "試吃數量"
+            .Item(.LastRow, "TAmt") = "試吃金額"
+            .Item(.LastRow, "TRate") = "試吃佔比"
+            .Item(.LastRow, "ODQty") = "報廢數量"
+            .Item(.LastRow, "ODAmt") = "報廢金額"
+            .Item(.LastRow, "ODRate") = "報廢佔比"
+            .Item(.LastRow, "LYKPTypeName") = "類別名稱"
+            .Item(.LastRow, "LYSaleQty") = "銷售數量"
+            .Item(.LastRow, "LYSaleAmt") = "銷售金額"
+            .Item(.LastRow, "DiffAmt") = "比較差異數"
+            .Item(.LastRow, "KEY") = "KEY"
+            .Item(.LastRow, "Rank") = "銷售排行"
             ' KPType and KEY are only used for row lookup and are hidden from the report.
-            .set_ColHidden("KPType", True)
-            .set_ColHidden("KEY", True)
+            .ColHidden("KPType") = True
+            .ColHidden("KEY") = True
         End With
 
         '出品分類(食材大分類)
@@ -159,8 +159,8 @@ Partial Public Class frmMain
                 If liRow > 0 Then
                     ' CInt stores the running sum as a whole number, so later text lookups on
                     ' SaleAmt match.
-                    lfg.set_Item(liRow, "SaleQty", CInt(ValFS(lfg.get_Item(liRow, "SaleQty")) + llSaleQty))
-                    lfg.set_Item(liRow, "SaleAmt", CInt(ValFS(lfg.get_Item(liRow, "SaleAmt")) + llSaleAmt))
+                    lfg.Item(liRow, "SaleQty") = CInt(ValFS(lfg.Item(liRow, "SaleQty")) + llSaleQty)
+                    lfg.Item(liRow, "SaleAmt") = CInt(ValFS(lfg.Item(liRow, "SaleAmt")) + llSaleAmt)
                 End If
                 lrs.MoveNext()
             Loop
@@ -183,15 +183,15 @@ Partial Public Class frmMain
                     llTAmt = 0
                     Select Case lsDelMark
                         Case "S"
-                            llTQty = ValFS(lfg.get_Item(liRow, "ODQty")) + llSaleQty
-                            llTAmt = ValFS(lfg.get_Item(liRow, "ODAmt")) + llSaleAmt
-                            lfg.set_Item(liRow, "ODQty", llTQty)
-                            lfg.set_Item(liRow, "ODAmt", llTAmt)
+                            llTQty = ValFS(lfg.Item(liRow, "ODQty")) + llSaleQty
+                            llTAmt = ValFS(lfg.Item(liRow, "ODAmt")) + llSaleAmt
+                            lfg.Item(liRow, "ODQty") = llTQty
+                            lfg.Item(liRow, "ODAmt") = llTAmt
                         Case "T"
-                            llTQty = ValFS(lfg.get_Item(liRow, "TQty")) + llSaleQty
-                            llTAmt = ValFS(lfg.get_Item(liRow, "TAmt")) + llSaleAmt
-                            lfg.set_Item(liRow, "TQty", llTQty)
-                            lfg.set_Item(liRow, "TAmt", llTAmt)
+                            llTQty = ValFS(lfg.Item(liRow, "TQty")) + llSaleQty
+                            llTAmt = ValFS(lfg.Item(liRow, "TAmt")) + llSaleAmt
+                            lfg.Item(liRow, "TQty") = llTQty
+                            lfg.Item(liRow, "TAmt") = llTAmt
                     End Select
                 End If
                 lrs.MoveNext()
@@ -208,8 +208,8 @@ Partial Public Class frmMain
                 llLYSaleAmt = ValFS("" & lrs!SumAmt)
                 liRow = lfg.FindRow(lsRefKPType, , "KPType")
                 If liRow > 0 Then
-                    lfg.set_Item(liRow, "LYSaleQty", CInt(ValFS(lfg.get_Item(liRow, "LYSaleQty")) + llLYSaleQty))
-                    lfg.set_Item(liRow, "LYSaleAmt", CInt(ValFS(lfg.get_Item(liRow, "LYSaleAmt")) + llLYSaleAmt))
+                    lfg.Item(liRow, "LYSaleQty") = CInt(ValFS(lfg.Item(liRow, "LYSaleQty")) + llLYSaleQty)
+                    lfg.Item(liRow, "LYSaleAmt") = CInt(ValFS(lfg.Item(liRow, "LYSaleAmt")) + llLYSaleAmt)
                 End If
                 lrs.MoveNext()
             Loop
@@ -238,8 +238,8 @@ Partial Public Class frmMain
 
                 liRow = lfg.FindRow(lsRefKPType, , "KPType")
                 If liRow > 0 Then
-                    lfg.set_Item(liRow, "SaleQty", CInt(ValFS(lfg.get_Item(liRow, "SaleQty")) + llSaleQty))
-                    lfg.set_Item(liRow, "SaleAmt", CInt(ValFS(lfg.get_Item(liRow, "SaleAmt")) + llSaleAmt))
+                    lfg.Item(liRow, "SaleQty") = CInt(ValFS(lfg.Item(liRow, "SaleQty")) + llSaleQty)
+                    lfg.Item(liRow, "SaleAmt") = CInt(ValFS(lfg.Item(liRow, "SaleAmt")) + llSaleAmt)
                 End If
                 lrs.MoveNext()
             Loop
@@ -264,8 +264,8 @@ Partial Public Class frmMain
 
                 liRow = lfg.FindRow(lsRefKPType, , "KPType")
                 If liRow > 0 Then
-                    lfg.set_Item(liRow, "LYSaleQty", CInt(ValFS(lfg.get_Item(liRow, "LYSaleQty")) + llLYSaleQty))
-                    lfg.set_Item(liRow, "LYSaleAmt", CInt(ValFS(lfg.get_Item(liRow, "LYSaleAmt")) + llLYSaleAmt))
+                    lfg.Item(liRow, "LYSaleQty") = CInt(ValFS(lfg.Item(liRow, "LYSaleQty")) + llLYSaleQty)
+                    lfg.Item(liRow, "LYSaleAmt") = CInt(ValFS(lfg.Item(liRow, "LYSaleAmt")) + llLYSaleAmt)
                 End If
                 lrs.MoveNext()
             Loop
@@ -280,8 +280,8 @@ Partial Public Class frmMain
             ' The grand total also counts zero rows. Zero amounts are left out of the ranking
             ' list, so a category with no sales never gets a rank.
             For liRow = liStartRow To lfg.LastRow
-                liSaleAmt += ValFS(lfg.get_Item(liRow, "SaleAmt"))
-                lsSaleAmt = lfg.get_Item(liRow, "SaleAmt")
+                liSaleAmt += ValFS(lfg.Item(liRow, "SaleAmt"))
+                lsSaleAmt = lfg.Item(liRow, "SaleAmt")
                 If ValFS(lsSaleAmt) = 0 Then Continue For
                 ' Duplicate amounts are added once, so tied categories share a single rank slot.
                 ' The Rows check keeps FindRow from running on an empty grid.
@@ -321,7 +321,7 @@ Partial Public Class frmMain
                 liSetRank = lfg.FindRow(lsRank, liStartRow, "SaleAmt")
 
                 Do
-                    lfg.set_Item(liSetRank, "Rank", (liColLoop + 1))
+                    lfg.Item(liSetRank, "Rank") = (liColLoop + 1)
                     liSetRank = lfg.FindRow(lsRank, liSetRank + 1, "SaleAmt")
                 Loop While (liSetRank > 0)
             End If
@@ -331,35 +331,35 @@ Partial Public Class frmMain
         Dim llRateAmt As Int64
         For liRow = liStartRow To lfg.LastRow
             llSaleAmtTotal = liSaleAmt
-            llRateAmt = ValFS(lfg.get_Item(liRow, "SaleAmt"))
+            llRateAmt = ValFS(lfg.Item(liRow, "SaleAmt"))
             If llSaleAmtTotal <> 0 Then
                 ' Rounds to two decimals of a percent. For example, 1234 of 5000 gives Int(2468 +
                 ' 0.5) / 100 = 24.68%.
-                lfg.set_Item(liRow, "SaleRate", Int(llRateAmt * 10000 / llSaleAmtTotal + 0.5) / 100 & "%")
+                lfg.Item(liRow, "SaleRate") = Int(llRateAmt * 10000 / llSaleAmtTotal + 0.5) / 100 & "%"
             Else
-                lfg.set_Item(liRow, "SaleRate", "0%")
+                lfg.Item(liRow, "SaleRate") = "0%"
             End If
 
             ' From here the row's own sales amount is the base, so tasting and waste rates are a
             ' share of that category's sales, not of the grand total. DiffAmt below also uses the
             ' row's sales.
-            llSaleAmtTotal = ValFS(lfg.get_Item(liRow, "SaleAmt"))
-            llRateAmt = ValFS(lfg.get_Item(liRow, "TAmt"))
+            llSaleAmtTotal = ValFS(lfg.Item(liRow, "SaleAmt"))
+            llRateAmt = ValFS(lfg.Item(liRow, "TAmt"))
             If llSaleAmtTotal <> 0 Then
-                lfg.set_Item(liRow, "TRate", Int(llRateAmt * 10000 / llSaleAmtTotal + 0.5) / 100 & "%")
+                lfg.Item(liRow, "TRate") = Int(llRateAmt * 10000 / llSaleAmtTotal + 0.5) / 100 & "%"
             Else
-                lfg.set_Item(liRow, "TRate", "0%")
+                lfg.Item(liRow, "TRate") = "0%"
             End If
 
-            llRateAmt = ValFS(lfg.get_Item(liRow, "ODAmt"))
+            llRateAmt = ValFS(lfg.Item(liRow, "ODAmt"))
             If llSaleAmtTotal <> 0 Then
-                lfg.set_Item(liRow, "ODRate", Int(llRateAmt * 10000 / llSaleAmtTotal + 0.5) / 100 & "%")
+                lfg.Item(liRow, "ODRate") = Int(llRateAmt * 10000 / llSaleAmtTotal + 0.5) / 100 & "%"
             Else
-                lfg.set_Item(liRow, "ODRate", "0%")
+                lfg.Item(liRow, "ODRate") = "0%"
             End If
 
-            llLYSaleAmt = ValFS(lfg.get_Item(liRow, "LYSaleAmt"))
-            lfg.set_Item(liRow, "DiffAmt", llSaleAmtTotal - llLYSaleAmt)
+            llLYSaleAmt = ValFS(lfg.Item(liRow, "LYSaleAmt"))
+            lfg.Item(liRow, "DiffAmt") = llSaleAmtTotal - llLYSaleAmt
         Next
 
         lfg.AutoSize(0, -1)
@@ -372,8 +372,8 @@ ErrorExit:
         On Error Resume Next
         Cursor = Cursors.Arrow
         sender.visible = True
-        frmV.RPT.set_ColHidden("KPType", False)
-        frmV.RPT.set_ColHidden("KEY", False)
+        frmV.RPT.ColHidden("KPType") = False
+        frmV.RPT.ColHidden("KEY") = False
         Exit Sub
 ErrorHandler:
         ErrorProc("cmdYNK07_Click")
@@ -404,7 +404,7 @@ ErrorHandler:
         Dim lsStoreIDList As String = ""
         Dim laStoreid As New List(Of String)
         For liRow = 1 To mfgStore.LastRow
-            If mfgStore.get_RowData(liRow) = "S" OrElse chkSelectALL.Checked Then
+            If mfgStore.RowData(liRow) = "S" OrElse chkSelectALL.Checked Then
                 lsStoreID = mfgStore(liRow, 0)
                 If lsStoreIDList <> "" Then
                     lsStoreIDList &= ","
@@ -435,12 +435,12 @@ ErrorHandler:
             .ColNames = "StoreID|OPDate|CheckNo|CheckAmt|AcctNo|OrderNo"
             .AddRow()
             .AddRow()
-            .set_Item(.LastRow, "StoreID", "店名")
-            .set_Item(.LastRow, "OPDate", "帳單日期")
-            .set_Item(.LastRow, "CheckNo", "帳單號碼")
-            .set_Item(.LastRow, "CheckAmt", "帳單金額")
-            .set_Item(.LastRow, "AcctNo", "匯款虛擬帳號")
-            .set_Item(.LastRow, "OrderNo", "訂單號碼")
+            .Item(.LastRow, "StoreID") = "店名"
+            .Item(.LastRow, "OPDate") = "帳單日期"
+            .Item(.LastRow, "CheckNo") = "帳單號碼"
+            .Item(.LastRow, "CheckAmt") = "帳單金額"
+            .Item(.LastRow, "AcctNo") = "匯款虛擬帳號"
+            .Item(.LastRow, "OrderNo") = "訂單號碼"
         End With
 
 
@@ -489,14 +489,14 @@ ErrorHandler:
                 End While
                 '組好字串
                 lfg.AddRow()
-                lfg.set_Item(lfg.LastRow, "Storeid", lsStoreID)
-                lfg.set_Item(lfg.LastRow, "opdate", lsOpDate)
-                lfg.set_Item(lfg.LastRow, "CheckNo", lsCheckNo)
+                lfg.Item(lfg.LastRow, "Storeid") = lsStoreID
+                lfg.Item(lfg.LastRow, "opdate") = lsOpDate
+                lfg.Item(lfg.LastRow, "CheckNo") = lsCheckNo
                 ' The amount goes through ValFS, so an empty or non-numeric value shows as 0.
-                lfg.set_Item(lfg.LastRow, "CheckAmt", llCheckAmt)
+                lfg.Item(lfg.LastRow, "CheckAmt") = llCheckAmt
                 ' The payment's own remark is shown as the virtual remittance account.
-                lfg.set_Item(lfg.LastRow, "AcctNo", lsRemark)
-                lfg.set_Item(lfg.LastRow, "OrderNo", lsRemarkStr)
+                lfg.Item(lfg.LastRow, "AcctNo") = lsRemark
+                lfg.Item(lfg.LastRow, "OrderNo") = lsRemarkStr
 
                 lrs.MoveNext()
             End While
