@@ -92,7 +92,7 @@ Partial Public Class frmMain
         xRPT.AddRow("天氣")
         For col = 1 To xRPT.LastCol
             ' Weather is written only in the first column of each day pair.
-            If col Mod 2 <> 0 Then
+            If col Mod 2 <> 0 AndAlso xRPT.ColData(col) <> "" Then
                 sOpDate = xRPT.ColData(col)
                 vSQL = "Select * from m_check where opdate = " & cnt.QuotDate(sOpDate)
                 vSQL = vSQL & " and storeid =  " & QuotStr(sStoreID, False)
@@ -570,10 +570,8 @@ Partial Public Class frmMain
                     sOpDate = poRS(0)
                     iQty = Val(poRS("sumQty"))
                     iAmt = Val(poRS("sumAmt"))
-                    ' Date rows are matched by their MM/dd label, as written when the rows were
-                    ' added.
-                    sOpDate = Format(CVDate(sOpDate), "MM/dd")
-                    iFindRow = xRPT.FindRow(sOpDate, 1, 0)
+                    ' Date rows follow one a day from iBRow (MM/dd labels repeat over a year).
+                    iFindRow = iBRow + DateDiff("d", mdDateB, CVDate(sOpDate))
                     If iFindRow > 0 Then
                         xRPT.Item(iFindRow, col) = iQty
                         xRPT.Item(iFindRow, col + 1) = iAmt

@@ -412,7 +412,7 @@ L1:
                 Dim lsDate As String, i4 As Integer, dDate As Date
                 Dim rs2 As FitsRS
                 Dim nRowQ, nRowA As Long
-                For iCol = 2 To .LastCol - 1
+                For iCol = 2 To .LastCol - 2
                     If iCol Mod 2 <> 1 Then
                         lsDate = .ColumnName(iCol)
                         vSQL = "Select itemName , sum(qty) as sumQty , sum(amt) as sumAmt from ordersum "
@@ -559,8 +559,10 @@ L1:
                     End While
                     ' Per-type sums go on the first row of the type's block; iRow then moves to
                     ' where the next block starts.
-                    .Item(iRow, "TypeCount") = .SumColumn(2, iRow, .LastRow)
-                    .Item(iRow, "TypeAmt") = .SumColumn(3, iRow, .LastRow)
+                    If iRow <= .LastRow Then
+                        .Item(iRow, "TypeCount") = .SumColumn(2, iRow, .LastRow)
+                        .Item(iRow, "TypeAmt") = .SumColumn(3, iRow, .LastRow)
+                    End If
                     iRow = .LastRow + 1
                     rs.movenext()
                 End While
@@ -638,7 +640,7 @@ L1:
             frmMsg.ShowMsg(bmBase._T("請先選擇單品"))
             Exit Sub
         End If
-        Dim lsPrintTitle As String = Strings.Left(cmdPrint_F.Text, cmdPrint_F.Text.Length - 3)
+        Dim lsPrintTitle As String = Strings.Left(cmdPrint_M.Text, cmdPrint_M.Text.Length - 3)
         CalcItemSalesTimeFiveDate(lsPrintTitle, txtItemName.Tag, txtItemName.Text, False)
 
     End Sub

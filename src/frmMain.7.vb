@@ -37,6 +37,7 @@ Partial Public Class frmMain
 
 		If pstrStore = "" Then
 			frmMsg.ShowMsg(_T("請選擇要查詢的分店", ""), "", False)
+			GoTo ExitSub
 		End If
 
 		mstrTitle = cmdYNK04.Text
@@ -178,6 +179,7 @@ ehCmd:
 
 		If pstrStore = "" Then
 			frmMsg.ShowMsg(_T("請選擇要查詢的分店", ""), "", False)
+			GoTo ExitSub
 		End If
 
 		mstrTitle = cmdYNK05.Text

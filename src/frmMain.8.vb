@@ -74,6 +74,7 @@ Partial Public Class frmMain
 
             If stores = "" Then
                 frmMsg.ShowMsg(_T("請選擇要查詢的分店"))
+                GoTo EndProc
             End If
 
             Dim title As String = Me.cmdYNK08.Text

@@ -74,6 +74,7 @@ Partial Public Class frmMain
         Next liRow
         If lsStoreIDList = "" Then
             frmMsg.ShowMsg(_T("請選擇要查詢的分店"))
+            GoTo ErrorExit
         End If
 
 
@@ -274,6 +275,7 @@ Partial Public Class frmMain
         ' The hidden fgSort grid is scratch space for the distinct sales amounts used in ranking.
         Dim lfgSort As New FitsGrid(fgSort) '使用暫存的fgsort
         lfgSort.Cols = 1
+        lfgSort.Rows = 0
         Dim liSaleAmt As Int64 = 0
         Dim lsSaleAmt As String
         With lfgSort
@@ -415,6 +417,7 @@ ErrorHandler:
         Next liRow
         If lsStoreIDList = "" Then
             frmMsg.ShowMsg(_T("請選擇要查詢的分店"))
+            GoTo ErrorExit
         End If
 
         Dim frmV As frmView

@@ -4,8 +4,9 @@ Public Class frmView
     Public RPT As FitsGrid
     Private mDefRptName As String = ""
     Private Sub cmdExit_Click(sender As System.Object, e As System.EventArgs) Handles cmdExit.Click
-        ' Hides rather than closes, so RPT and the form can be reused.
-        Hide()
+        ' Hides rather than closes, so RPT and the form can be reused. Ending the dialog through
+        ' DialogResult also enables the main window again, which a plain Hide leaves disabled on Mono.
+        Me.DialogResult = DialogResult.Cancel
     End Sub
     Private Sub SaveToFile(ByVal psFile As String)
         On Error GoTo errproc

@@ -43,10 +43,11 @@ Module Harness
         AddHandler t.Tick, Sub()
                                For Each f As Form In Application.OpenForms.Cast(Of Form).ToList
                                    If Not f.Visible Then Continue For
+                                   ' Closed with the window's own exit button, as a user does.
                                    If TypeOf f Is frmView Then
-                                       rpt = New FitsGrid(CType(f, frmView).fgRpt) : f.Hide()
+                                       rpt = New FitsGrid(CType(f, frmView).fgRpt) : CType(f, frmView).cmdExit.PerformClick()
                                    ElseIf TypeOf f Is frmMsg Then
-                                       Messages.Add(CType(f, frmMsg).txtMsg.Text) : f.Hide()
+                                       Messages.Add(CType(f, frmMsg).txtMsg.Text) : CType(f, frmMsg).cmdExit.PerformClick()
                                    End If
                                Next
                            End Sub
