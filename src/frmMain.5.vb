@@ -521,6 +521,7 @@ NEXT_STORE:
         bmBase.DoEvents()
 
         oFormView = New frmView
+        oFormView.InitForm(100, sender.Text)
         sKey = _T("品名#銷售金額#數量#")
         oFormView.lblTitle.Text = sender.Text
 

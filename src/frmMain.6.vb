@@ -77,6 +77,7 @@ Partial Public Class frmMain
         DoEvents()
 
         fForm = New frmView
+        fForm.InitForm(100, sender.Text)
         ' Both ends are moved to the first of their month, so the report always covers whole
         ' months.
         mdDate = New Date(mdDateB.Year, mdDateB.Month, 1)

@@ -52,8 +52,11 @@ Module Harness
                                Next
                            End Sub
         t.Start()
-        pAction()
-        t.Stop()
+        Try
+            pAction()
+        Finally
+            t.Stop()
+        End Try
         Return rpt
     End Function
 
