@@ -106,9 +106,8 @@ Partial Public Class frmMain
 
             txtDateB.Text = sDateB : txtDateE.Text = sDateE
             i = fgStore.FindRow(sStoreID, 0, 0)
-            ' This marks the given store in addition to the first store, which keeps its earlier
-            ' "S" mark.
-            If i > 0 Then fgStore.RowData(i) = "S"
+            ' The given store takes the place of the first store's default "S" mark.
+            If i > 0 Then fgStore.RowData(1) = "" : fgStore.RowData(i) = "S"
 
             My.Application.FileName = sFileName
 
