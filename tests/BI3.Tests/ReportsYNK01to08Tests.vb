@@ -21,6 +21,18 @@ Public Class ReportsYNK01to08Tests
     End Function
 
     <Fact>
+    Sub ErrorInAReportIsLoggedAndShown()
+        ' YNK01 hands the date text to the SQL as typed; PostgreSQL refuses 2025/02/30.
+        Dim f = NewMain("2025/02/30", "2025/03/05")
+        Dim g = Click(f.cmdYNK01)
+        f.Close()
+        Assert.Null(g)
+        Dim sMsg = Assert.Single(Messages)
+        Assert.StartsWith("cmdYNK01_Click:", sMsg)
+        Assert.Contains(sMsg, IO.File.ReadAllText(gLOGFile))
+    End Sub
+
+    <Fact>
     Sub YNK01_PickedUpOrders()
         ' PO005 (type P), PO006 (voided) and PO004 (open) are left out; PO007 (type 1) stays.
         Dim g = Run(Function(f) f.cmdYNK01)
