@@ -60,6 +60,11 @@ Module Harness
         Return rpt
     End Function
 
+    ''' <summary>Cells piCol1 to piCol2 of row piRow, joined by "|".</summary>
+    Function Cells(g As FitsGrid, piRow As Integer, piCol1 As Integer, piCol2 As Integer) As String
+        Return String.Join("|", Enumerable.Range(piCol1, piCol2 - piCol1 + 1).Select(Function(c) g(piRow, c) & ""))
+    End Function
+
     ''' <summary>The row whose column 0 holds the text, or -1.</summary>
     Function RowOf(g As FitsGrid, psText As String) As Integer
         Return g.FindRow(psText, 0, 0)

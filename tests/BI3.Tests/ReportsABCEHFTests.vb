@@ -2,15 +2,6 @@ Imports BI3
 
 ''' <summary>Reports A, B, C, E, H, F on the sample databases (2025/03/03-05, S01 marked and current).</summary>
 Public Class ReportsABCEHFTests
-    ''' <summary>Cells c1 to c2 of row r, joined by "|".</summary>
-    Private Shared Function Cells(g As FitsGrid, r As Integer, c1 As Integer, c2 As Integer) As String
-        Dim a As New List(Of String)
-        For c As Integer = c1 To c2
-            a.Add(g(r, c) & "")
-        Next
-        Return String.Join("|", a)
-    End Function
-
     Private Shared Function WithItem(f As frmMain, Optional pb2 As Boolean = False) As frmMain
         Dim t = If(pb2, f.txtItemName2, f.txtItemName)
         t.Text = "紅豆麵包" : t.Tag = "P001"
@@ -24,7 +15,6 @@ Public Class ReportsABCEHFTests
         Assert.Equal("1000", g(RowOf(g, "03月03日"), "S01").ToString)
         Assert.Equal("3300", g(RowOf(g, "小計"), "S01").ToString)
         f.Close()
-        ' Under Mono a report window leaves frmMain disabled, so each click gets a fresh one.
         f = NewMain()
         f.chkSelectALL.Checked = True
         f.optCheckCount.PerformClick()

@@ -123,7 +123,7 @@ Public Class ReportsNOPTests
                                    Catch ex As Exception
                                        err = ex
                                    End Try
-                                   tDlg.Stop() : w.Hide()
+                                   tDlg.Stop() : w.cmdExit.PerformClick()
                                Next
                            End Sub
         t.Start() : pButton.PerformClick() : t.Stop()

@@ -2,7 +2,6 @@ Imports BI3
 
 ''' <summary>YNK01-05 (pre-orders) and YNK08 (items per category), S01, 2025/03/03-05 unless said.</summary>
 Public Class ReportsYNK01to08Tests
-    ' A fresh main window per click: under Mono a hidden modal window leaves the owner disabled.
     Private Shared Function Run(pButton As Func(Of frmMain, Button), Optional pbPO As Boolean = False, Optional pbNoStore As Boolean = False) As FitsGrid
         Dim f = NewMain()
         f.chkPO.Checked = pbPO
@@ -17,7 +16,7 @@ Public Class ReportsYNK01to08Tests
         Dim r = g.FindRow(psText, 0, psCol)
         Assert.True(r > 0, psText & " not found")
         If piCol2 < 0 Then piCol2 = g.LastCol
-        Return String.Join("|", Enumerable.Range(piCol1, piCol2 - piCol1 + 1).Select(Function(c) g(r, c) & ""))
+        Return Cells(g, r, piCol1, piCol2)
     End Function
 
     <Fact>

@@ -2,20 +2,14 @@ Imports BI3
 
 ''' <summary>YNK07, YNK06, YNK09, ACCT01, ReportSY and YNK10 on the sample databases (2025/03/03-05).</summary>
 Public Class ReportsYNK06to10Tests
-    ''' <summary>Cells c1..c2 of row r joined with "|".</summary>
-    Private Function Line(g As FitsGrid, r As Integer, c1 As Integer, c2 As Integer) As String
-        Dim a As New List(Of String)
-        For c = c1 To c2 : a.Add(g(r, c) & "") : Next
-        Return String.Join("|", a)
-    End Function
 
     <Fact>
     Sub YNK07CategoriesWithRankAndLastYear()
         Dim f = NewMain()
         Dim g = Click(f.cmdYNK07)
         ' KPTypeName|SaleQty|SaleAmt|SaleRate|Rank|TQty|TAmt|TRate|ODQty|ODAmt|ODRate|LYKPTypeName|LYSaleQty|LYSaleAmt|DiffAmt
-        Assert.Equal("麵包|30|600|60%|1|3|60|10%|||0%||15|300|300", Line(g, RowOf(g, "A"), 1, 15))
-        Assert.Equal("蛋糕|4|400|40%|2|||0%|1|100|25%||2|200|200", Line(g, RowOf(g, "B"), 1, 15))
+        Assert.Equal("麵包|30|600|60%|1|3|60|10%|||0%||15|300|300", Cells(g, RowOf(g, "A"), 1, 15))
+        Assert.Equal("蛋糕|4|400|40%|2|||0%|1|100|25%||2|200|200", Cells(g, RowOf(g, "B"), 1, 15))
         f.Close()
     End Sub
 
@@ -24,16 +18,16 @@ Public Class ReportsYNK06to10Tests
         Dim f = NewMain()
         f.chkPO.Checked = True
         Dim g = Click(f.cmdYNK07)
-        Assert.Equal("麵包|50|1000|62.5%|1|3|60|6%|||0%||20|400|600", Line(g, RowOf(g, "A"), 1, 15))
-        Assert.Equal("蛋糕|6|600|37.5%|2|||0%|1|100|16.67%||2|200|400", Line(g, RowOf(g, "B"), 1, 15))
+        Assert.Equal("麵包|50|1000|62.5%|1|3|60|6%|||0%||20|400|600", Cells(g, RowOf(g, "A"), 1, 15))
+        Assert.Equal("蛋糕|6|600|37.5%|2|||0%|1|100|16.67%||2|200|400", Cells(g, RowOf(g, "B"), 1, 15))
         ' Second run in the same session, S02 only: its amounts alone decide the rank.
         f.chkPO.Checked = False
         Dim st As New FitsGrid(f.fgStore)
         st.RowData(1) = "" : st.RowData(2) = "S"
         g = Click(f.cmdYNK07)
         Assert.NotNull(g)
-        Assert.Equal("麵包|24|480|44.44%|2", Line(g, RowOf(g, "A"), 1, 5))
-        Assert.Equal("蛋糕|6|600|55.56%|1", Line(g, RowOf(g, "B"), 1, 5))
+        Assert.Equal("麵包|24|480|44.44%|2", Cells(g, RowOf(g, "A"), 1, 5))
+        Assert.Equal("蛋糕|6|600|55.56%|1", Cells(g, RowOf(g, "B"), 1, 5))
         f.Close()
     End Sub
 
@@ -43,8 +37,8 @@ Public Class ReportsYNK06to10Tests
         f.chkSelectALL.Checked = True
         Dim g = Click(f.cmdYNK06)
         Dim r = RowOf(g, "店名")
-        Assert.Equal("S01|2025/03/04|C0001|500|9981234567|PO001", Line(g, r + 1, 0, 5))
-        Assert.Equal("S02|2025/03/05|C0002|300|9987654321|PO003", Line(g, r + 2, 0, 5))
+        Assert.Equal("S01|2025/03/04|C0001|500|9981234567|PO001", Cells(g, r + 1, 0, 5))
+        Assert.Equal("S02|2025/03/05|C0002|300|9987654321|PO003", Cells(g, r + 2, 0, 5))
         Assert.Equal(r + 2, g.LastRow)
         f.Close()
     End Sub
@@ -55,13 +49,13 @@ Public Class ReportsYNK06to10Tests
         f.chkSelectALL.Checked = True
         Dim g = Click(f.cmdYNK09)
         Dim r = RowOf(g, "紅豆麵包")
-        Assert.Equal("紅豆麵包|P001|-2|20|-40", Line(g, r, 0, 4))
-        Assert.Equal("草莓蛋糕|P002|1|100|100", Line(g, r + 1, 0, 4))
-        Assert.Equal("總計||-1||60", Line(g, r + 2, 0, 4))
+        Assert.Equal("紅豆麵包|P001|-2|20|-40", Cells(g, r, 0, 4))
+        Assert.Equal("草莓蛋糕|P002|1|100|100", Cells(g, r + 1, 0, 4))
+        Assert.Equal("總計||-1||60", Cells(g, r + 2, 0, 4))
         r = g.FindRow("S02", 0, 1)
         r = g.FindRow("紅豆麵包", r, 0)
-        Assert.Equal("紅豆麵包|P001|-3|20|-60", Line(g, r, 0, 4))
-        Assert.Equal("總計||-3||-60", Line(g, r + 1, 0, 4))
+        Assert.Equal("紅豆麵包|P001|-3|20|-60", Cells(g, r, 0, 4))
+        Assert.Equal("總計||-3||-60", Cells(g, r + 1, 0, 4))
         f.Close()
     End Sub
 
@@ -71,10 +65,10 @@ Public Class ReportsYNK06to10Tests
         f.chkSelectALL.Checked = True
         Dim g = Click(f.cmdACCT01)
         Dim r = RowOf(g, "招待原因:試吃")
-        Assert.Equal("紅豆麵包|P001|3|60||", Line(g, r + 2, 0, 5))
+        Assert.Equal("紅豆麵包|P001|3|60||", Cells(g, r + 2, 0, 5))
         r = RowOf(g, "招待原因:主管招待")
-        Assert.Equal("紅豆麵包|P001|1|20||", Line(g, r + 2, 0, 5))
-        Assert.Equal("草莓蛋糕|P002|||2|200", Line(g, r + 3, 0, 5))
+        Assert.Equal("紅豆麵包|P001|1|20||", Cells(g, r + 2, 0, 5))
+        Assert.Equal("草莓蛋糕|P002|||2|200", Cells(g, r + 3, 0, 5))
         f.Close()
     End Sub
 
@@ -94,8 +88,8 @@ Public Class ReportsYNK06to10Tests
     Sub YNK10StockReconciliation()
         Dim f = NewMain()
         Dim g = Click(f.cmdYNK10)
-        Assert.Equal("001|S01|麵包|A01|紅豆麵包|個|6|10|16|2|1|16|0|3|1|0|-1", Line(g, g.FindRow("紅豆麵包", 0, 4), 0, 16))
-        Assert.Equal("001|S01|蛋糕|B01|草莓蛋糕|盒|1|3|2|0|0|4|1|0|0|0|1", Line(g, g.FindRow("草莓蛋糕", 0, 4), 0, 16))
+        Assert.Equal("001|S01|麵包|A01|紅豆麵包|個|6|10|16|2|1|16|0|3|1|0|-1", Cells(g, g.FindRow("紅豆麵包", 0, 4), 0, 16))
+        Assert.Equal("001|S01|蛋糕|B01|草莓蛋糕|盒|1|3|2|0|0|4|1|0|0|0|1", Cells(g, g.FindRow("草莓蛋糕", 0, 4), 0, 16))
         f.Close()
     End Sub
 
