@@ -60,6 +60,11 @@ Module Harness
         Return rpt
     End Function
 
+    ''' <summary>The item as the picker leaves it: name in Text, code in Tag.</summary>
+    Sub PickItem(t As TextBox)
+        t.Text = "紅豆麵包" : t.Tag = "P001"
+    End Sub
+
     ''' <summary>Cells piCol1 to piCol2 of row piRow, joined by "|".</summary>
     Function Cells(g As FitsGrid, piRow As Integer, piCol1 As Integer, piCol2 As Integer) As String
         Return String.Join("|", Enumerable.Range(piCol1, piCol2 - piCol1 + 1).Select(Function(c) g(piRow, c) & ""))

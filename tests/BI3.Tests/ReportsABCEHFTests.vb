@@ -2,12 +2,6 @@ Imports BI3
 
 ''' <summary>Reports A, B, C, E, H, F on the sample databases (2025/03/03-05, S01 marked and current).</summary>
 Public Class ReportsABCEHFTests
-    Private Shared Function WithItem(f As frmMain, Optional pb2 As Boolean = False) As frmMain
-        Dim t = If(pb2, f.txtItemName2, f.txtItemName)
-        t.Text = "紅豆麵包" : t.Tag = "P001"
-        Return f
-    End Function
-
     <Fact>
     Sub A_MeasurePerStorePerDay()
         Dim f = NewMain()
@@ -52,7 +46,8 @@ Public Class ReportsABCEHFTests
 
     <Fact>
     Sub E_ItemPerDayPerStore()
-        Dim f = WithItem(NewMain())
+        Dim f = NewMain()
+        PickItem(f.txtItemName)
         f.chkSelectALL.Checked = True
         Dim g = Click(f.cmdPrint_E)
         Assert.Equal("P001|紅豆麵包|數量|金額|數量|金額|數量|金額", Cells(g, RowOf(g, "P001"), 0, 7))
@@ -63,7 +58,8 @@ Public Class ReportsABCEHFTests
 
     <Fact>
     Sub E_RangeOverAYearKeepsEachDayOnItsOwnRow()
-        Dim f = WithItem(NewMain("2024/03/04", "2025/03/05"))
+        Dim f = NewMain("2024/03/04", "2025/03/05")
+        PickItem(f.txtItemName)
         Dim g = Click(f.cmdPrint_E)
         Dim r = RowOf(g, "03/04")
         Assert.Equal("15|300", Cells(g, r, 2, 3))
@@ -74,7 +70,8 @@ Public Class ReportsABCEHFTests
 
     <Fact>
     Sub H_MemberBillsOnly()
-        Dim f = WithItem(NewMain(), True)
+        Dim f = NewMain()
+        PickItem(f.txtItemName2)
         f.chkSelectALL.Checked = True
         Dim g = Click(f.cmdPrint_H)
         Assert.Equal("4|80|8|160|12|240", Cells(g, RowOf(g, "03/03"), 2, 7))
@@ -84,7 +81,8 @@ Public Class ReportsABCEHFTests
 
     <Fact>
     Sub F_ItemPerTimeSlot()
-        Dim f = WithItem(NewMain())
+        Dim f = NewMain()
+        PickItem(f.txtItemName)
         f.chkSelectALL.Checked = True
         Dim g = Click(f.cmdPrint_F)
         Assert.Equal("13:59|12|240|24|480|36|720", Cells(g, RowOf(g, "11:00"), 1, 7))

@@ -2,11 +2,6 @@ Imports BI3
 
 ''' <summary>Reports I, G, J, K, L, M clicked on a real frmMain; figures worked out from stubs/db.</summary>
 Public Class ReportsIGJKLMTests
-    ''' <summary>The item as the picker leaves it: name in Text, code in Tag.</summary>
-    Private Sub PickItem(t As TextBox)
-        t.Text = "紅豆麵包" : t.Tag = "P001"
-    End Sub
-
     Private Sub AssertRow(g As FitsGrid, r As Integer, ParamArray cells() As Object)
         For i = 0 To cells.Length - 1 Step 2
             Assert.Equal(cells(i + 1) & "", g(r, cells(i)) & "")
