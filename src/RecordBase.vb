@@ -126,7 +126,7 @@ Public MustInherit Class RecordBase
     End Property
     Public ReadOnly Property FileDate() As String
         Get
-            Return Item("CorpBNo")
+            Return Item("FileDate")
         End Get
     End Property
     Public ReadOnly Property UpdDate() As String

@@ -14,7 +14,7 @@ Partial Public Class frmMain
             lblMsg.Text = _T("請輸入查詢起日", "")
             Return False
         End If
-        If pbOneDate AndAlso txtDateE.Text.Trim = "" Then
+        If Not pbOneDate AndAlso txtDateE.Text.Trim = "" Then
             lblMsg.Text = _T("請輸入查詢迄日", "")
             Return False
         End If
@@ -238,6 +238,7 @@ lError:
                     .Item(.LastRow, sStoreID) = iQty
                     rs.MoveNext()
                 Loop
+                rs.Close()
                 ' Sums the store columns only, leaving out Total and Remark.
                 aV = .SumRow(.LastRow, 1, .LastCol - 2)
                 .Item(.LastRow, "Total") = aV

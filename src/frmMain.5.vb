@@ -243,6 +243,7 @@ Partial Public Class frmMain
             Next
 
         End With
+        oRPT.Close()
 
         Me.Cursor = Cursors.Arrow
 
@@ -280,7 +281,7 @@ Partial Public Class frmMain
 
 
         If Me.CheckForm(False) = False Then Exit Sub
-        sPrintTitle = Microsoft.VisualBasic.Left(TryCast(sender, Windows.Forms.Button).Text, cmdPrint_L.Text.Length - 3)
+        sPrintTitle = Microsoft.VisualBasic.Left(TryCast(sender, Windows.Forms.Button).Text, cmdPrint_N.Text.Length - 3)
         Dim oFormView As New frmView
 
 
@@ -540,9 +541,8 @@ NEXT_STORE:
             iy = 0
             For ix = 1 To mfgStore.LastRow
                 If chkSelectALL.Checked OrElse mfgStore.RowData(ix) = "S" Then
-                    ' The store id goes in column 1 + ix, so its position follows its row in the
-                    ' store list, not the count of chosen stores.
-                    .Item(.Rows - 1, 1 + ix) = mfgStore.Item(ix, 0)
+                    ' The chosen stores' ids follow one another from column 2.
+                    .Item(.Rows - 1, 2 + iy) = mfgStore.Item(ix, 0)
                     iy = iy + 1
                 End If
             Next
@@ -602,10 +602,8 @@ NEXT_STORE:
                     vSQL = vSQL & " from ordersum  "
 
                     vSQL = vSQL & " Where OrderDate = " & FitsDB.goFC.QuotDate(OneDate)
-                    ' Daily cells always use Price > 0, whatever chkNoCalcByZero says. With the
-                    ' box unchecked, quantities in columns 1 and 2 can include zero-priced sales
-                    ' that the daily cells leave out.
-                    vSQL = vSQL & " And Price > 0 "
+                    ' Daily cells take the same price filter as columns 1 and 2.
+                    If chkNoCalcByZero.Checked Then vSQL = vSQL & " And Price > 0 " Else vSQL = vSQL & " And Price >= 0 "
 
                     vSQL = vSQL & " And ItemName = " & QuotStr(sItemName)
 

@@ -102,7 +102,7 @@ Partial Public Class frmMain
             mColumn = 0
             For mRow = 1 To mfgStore.LastRow
                 If chkSelectALL.Checked OrElse mfgStore.RowData(mRow) = "S" Then
-                    .Item(.Rows - 1, 1 + mRow) = mfgStore.Item(mRow, 0)
+                    .Item(.Rows - 1, 2 + mColumn) = mfgStore.Item(mRow, 0)
                     mColumn = mColumn + 1
                 End If
             Next
@@ -126,8 +126,7 @@ Partial Public Class frmMain
             ' The end is the last day of the end month. For an end month of February, March 1
             ' minus one day gives February's last day.
             vSQL = vSQL & " And opdate <= " & goFC.QuotDate(mdDate2.AddMonths(1).AddDays(-1))
-            ' This checkbox only affects the totals query. The monthly queries below always use
-            ' Price > 0.
+            ' The monthly queries below take the same price filter.
             If chkNoCalcByZero.Checked Then
                 vSQL = vSQL & " And Price > 0 "
             Else
@@ -169,10 +168,7 @@ Partial Public Class frmMain
                     vSQL = vSQL & " from ordersum  "
                     vSQL = vSQL & " Where opDate >= " & goFC.QuotDate(mdDate3)
                     vSQL = vSQL & "   And opDate <= " & goFC.QuotDate(mdDate3.AddMonths(1).AddDays(-1))
-                    ' Unlike the totals query, this always excludes zero-priced lines. Unless zero
-                    ' prices are excluded above, the month columns can add up to less than columns
-                    ' 1 and 2.
-                    vSQL = vSQL & " And Price > 0 "
+                    If chkNoCalcByZero.Checked Then vSQL = vSQL & " And Price > 0 " Else vSQL = vSQL & " And Price >= 0 "
                     vSQL = vSQL & " And ItemName = " & QuotStr(mProductName, False)
 
                     vSQL = vSQL & "  and storeid in ( " & mStoreID & ")"

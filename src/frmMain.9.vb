@@ -143,6 +143,8 @@ Partial Public Class frmMain
             ' The connection is looked up by the second store-grid column. The quoted ID list used
             ' in the purchase-order queries comes from the first column.
             Dim lcnStore As FitsConnection = BHQ.GetStore(lsStoreid, msHostIP, msHostIP2)
+            ' Stores without a connection are skipped, and the report goes on with the rest.
+            If lcnStore Is Nothing Then Continue For
             ' Each branch has its own connection, so sales are fetched per branch and added into
             ' the shared category rows. Only rows with an empty delmark count as sales.
             lcnStore.SQL = "select refkptype , sum(qty) as sumQty , sum(Amt) as sumAmt from orderi " & _

@@ -1,6 +1,6 @@
 ''' <summary>
-''' Reused for timed notices and confirmations. Each Show method resets only the buttons, timer and
-''' countdown it uses before showing.
+''' Reused for timed notices and confirmations. Each Show method resets the buttons, timer and
+''' countdown it uses before showing; the modal ones first end a notice from ShowGO (EndNotice).
 ''' </summary>
 Public Class frmMsg
     Private miWaitTime As Integer = 0
@@ -40,6 +40,7 @@ L1:     Call ErrorProc("ShowGO")
     ''' other way of closing gives False.
     ''' </summary>
     Public Function Sure(ByVal psMsg As String, Optional ByVal psTitle As String = "", Optional ByVal psOKButtonText As String = "", Optional ByVal psCancelButtonText As String = "") As Boolean
+        EndNotice()
         txtMsg.Text = psMsg
         If psTitle = "" Then
             Me.Text = _T("訊息視窗", "")
@@ -76,9 +77,7 @@ L1:     Call ErrorProc("ShowGO")
 
         ' ShowDialog throws on a form that is already visible, so a notice still open from ShowGO
         ' is hidden first.
-        If Me.Visible = True Then
-            Me.Hide()
-        End If
+        EndNotice()
 
         txtMsg.Text = psMsg
         If psTitle = "" Then
@@ -118,6 +117,7 @@ L2:     Call ErrorSave("ShowMsg", "")
         On Error GoTo L1
         Dim fs_FuncName As String = ""
         Dim fs_Caption As String = ""
+        EndNotice()
         txtMsg.Font = New Font("新細明體", 28, FontStyle.Bold)
 
         txtMsg.Text = psMsg
@@ -153,6 +153,7 @@ L1:     Call ErrorProc("ShowMsgLF")
         Dim fs_FuncName As String = ""
         Dim fs_Caption As String = ""
         ShowMsg = False
+        EndNotice()
 
         txtMsg.Text = psMsg
         cmdOK.Visible = False
@@ -182,6 +183,7 @@ L1:     Call ErrorProc("ShowMsg")
     ''' returns True on any close.
     ''' </summary>
     Public Function ShowMsg(ByVal psMsg As String, ByVal psTitle As String, ByVal psReturn As String) As Boolean
+        EndNotice()
         txtMsg.Text = psMsg
         Me.Text = psTitle
 
@@ -199,6 +201,17 @@ L1:     Call ErrorProc("ShowMsg")
         End If
         Return False
     End Function
+
+    ''' <summary>
+    ''' Ends a notice that ShowGO left up or whose timer still runs, which would otherwise end the
+    ''' next dialog unanswered. Its window goes too: Mono's ShowDialog disables every form still
+    ''' open, the dialog itself included.
+    ''' </summary>
+    Private Sub EndNotice()
+        Timer1.Enabled = False
+        If Me.Visible = True Then Me.Hide()
+        If Me.IsHandleCreated Then Me.DestroyHandle()
+    End Sub
 
     Private Sub fmMsg_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Load
         On Error Resume Next

@@ -71,9 +71,7 @@ errproc:
             .Filter = "Excel檔案|*.xls"
             If .ShowDialog = Windows.Forms.DialogResult.OK Then
                 sFile = .FileName
-                If bmBase.FileExists(sFile) Then Kill(sFile)
-                RPT.SaveToExcel(sFile, "")
-                lblMsg.Text = bmBase._T("已存檔:", "") & sFile
+                SaveToFile(sFile)
             End If
         End With
     End Sub

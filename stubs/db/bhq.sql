@@ -56,9 +56,10 @@ insert into menuitem values
   (1, 1, '紅豆麵包', 'P001', 'x/A01/個', 'A', 20),
   (2, 1, '草莓蛋糕', 'P002', 'x/B01/盒', 'B', 100),
   (900, 1, '購物袋', 'P900', 'x/Z01/個', '', 2);
+-- TBLTYPE 團體 has no tables in any store (L).
 insert into xxcode values
   ('KPTYPE', 'A', '麵包', ''), ('KPTYPE', 'B', '蛋糕', ''),
-  ('TBLTYPE', '1', '本國', ''), ('TBLTYPE', '2', '外國', ''),
+  ('TBLTYPE', '1', '本國', ''), ('TBLTYPE', '2', '外國', ''), ('TBLTYPE', '3', '團體', ''),
   ('FreeTypeCode', 'F1', '主管招待', ''), ('FreeTypeCode', 'T1', '試吃', ''),
   ('KPGroup', 'G1', '烘焙部', 'A/B'), ('KPGroup', 'G2', '蛋糕部', 'B'), ('KPGroup', 'G3', '未分類', ''),
   ('shipterm', '1', '門市自取', ''), ('shipterm', '2', '宅配', ''),

@@ -109,7 +109,7 @@ Public Class MainWindowTests
         f.txtDateE.Text = "2025/02/30"
         Assert.False(f.ValidateChildren())
         Assert.Equal("日期格式不正確", f.lblMsg.Text)
-        For Each c In {({"", "", "請輸入查詢起日"}), ({"x", "", "查詢起日格式錯誤"}), ({"2025/03/05", "", "查詢迄日格式錯誤"}), ({"2025/03/05", "2025/03/04", "查詢迄日晚於查詢起日"})}
+        For Each c In {({"", "", "請輸入查詢起日"}), ({"x", "2025/03/05", "查詢起日格式錯誤"}), ({"2025/03/05", "", "請輸入查詢迄日"}), ({"2025/03/05", "y", "查詢迄日格式錯誤"}), ({"2025/03/05", "2025/03/04", "查詢迄日晚於查詢起日"})}
             f.txtDateB.Text = c(0) : f.txtDateE.Text = c(1)
             Assert.Null(Click(f.cmdPrint_A))
             Assert.Equal(c(2), f.lblMsg.Text)
@@ -144,24 +144,61 @@ Public Class MainWindowTests
     <Fact>
     Sub ReportWindowSavesExcelOverAnOldFileAndCloses()
         Dim f = NewMain()
-        Dim sFile = IO.Path.Combine(IO.Path.GetTempPath, Guid.NewGuid.ToString("N") & ".xls"), sMsg = ""
+        Dim sFile = IO.Path.Combine(IO.Path.GetTempPath, Guid.NewGuid.ToString("N") & ".xls"), sMsg = "", sErr = ""
         IO.File.WriteAllText(sFile, "old")
         ' Mono's save dialog gets the file name; its question whether to replace the file gets OK.
+        Dim Save = Sub(v As frmView, psFile As String)
+                       Answer(Of Form)(AddressOf v.cmdSaveExcel.PerformClick,
+                           Sub(d)
+                               d.Controls.OfType(Of ComboBox).First(Function(c) c.Text = "每日營業統計表").Text = psFile
+                               Answer(Of Form)(AddressOf d.Controls.OfType(Of Button).First(Function(b) b.Text = "Save").PerformClick,
+                                               Sub(q) q.Controls.OfType(Of Button).First(Function(b) b.Text = "OK").PerformClick(), Function(q) q IsNot d AndAlso q.GetType.Namespace = "System.Windows.Forms")
+                           End Sub, Function(d) d.GetType.Namespace = "System.Windows.Forms")
+                   End Sub
         Answer(Of frmView)(AddressOf f.cmdPrint_A.PerformClick,
             Sub(v)
-                Answer(Of Form)(AddressOf v.cmdSaveExcel.PerformClick,
-                    Sub(d)
-                        d.Controls.OfType(Of ComboBox).First(Function(c) c.Text = "每日營業統計表").Text = sFile
-                        Answer(Of Form)(AddressOf d.Controls.OfType(Of Button).First(Function(b) b.Text = "Save").PerformClick,
-                                        Sub(q) q.Controls.OfType(Of Button).First(Function(b) b.Text = "OK").PerformClick(), Function(q) q IsNot d AndAlso q.GetType.Namespace = "System.Windows.Forms")
-                    End Sub, Function(d) d.GetType.Namespace = "System.Windows.Forms")
+                ' A folder that takes no files: the error is shown and the window stays up.
+                Answer(Of frmMsg)(Sub() Save(v, "/proc/bi3.xls"),
+                    Sub(m)
+                        sErr = m.txtMsg.Text : m.cmdExit.PerformClick()
+                    End Sub)
+                Save(v, sFile)
                 sMsg = v.lblMsg.Text
                 v.cmdExit.PerformClick()
             End Sub)
+        Assert.StartsWith("SaveToFile:", sErr)
         Assert.Equal("已存檔:" & sFile, sMsg)
         Assert.Contains(XlsRows(sFile), Function(r) r(0) = "小計" AndAlso r(1) = "3300")
         Assert.True(f.Enabled)
         IO.File.Delete(sFile) : f.Close()
+    End Sub
+
+    ''' <summary>A dialog after a timed notice (ShowGO), still up or already hidden, shows and waits for its answer.</summary>
+    <Fact>
+    Sub DialogAfterTimedNoticeWaitsForItsAnswer()
+        Dim shows As New List(Of Func(Of frmMsg, Boolean)) From {
+            Function(m) m.Sure("q"), Function(m) m.ShowMsg("q", "", "Y"), Function(m) m.ShowMsg("q", 5),
+            Function(m)
+                m.ShowMsgLF("q", 5)
+                Return True
+            End Function}
+        ' Cases 4 and 5: the notice has hidden itself already, its timer running on.
+        For i = 0 To 5
+            Dim m As New frmMsg, seen As New List(Of String)
+            m.ShowGO("notice", "", 0)
+            If i >= 4 Then Pause(2) : Assert.False(m.Visible)
+            Dim t As New Timer With {.Interval = 1500}
+            AddHandler t.Tick, Sub()
+                                   For Each w In Application.OpenForms.OfType(Of frmMsg).Where(Function(x) x.Visible).ToList
+                                       seen.Add(w.txtMsg.Text)
+                                       Call If(w.cmdOK.Visible, w.cmdOK, w.cmdExit).PerformClick()
+                                   Next
+                               End Sub
+            t.Start()
+            Assert.True(shows(i Mod 4)(m))
+            t.Stop() : m.Dispose()
+            Assert.Equal({"q"}, seen)
+        Next
     End Sub
 
     <Fact>

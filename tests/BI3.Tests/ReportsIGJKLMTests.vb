@@ -85,6 +85,8 @@ Public Class ReportsIGJKLMTests
         AssertRow(g, r, "TblName", "內用", "Count", 3, "Amt", 240, "TypeCount", 6, "TypeAmt", 1000)
         AssertRow(g, r + 1, "TblName", "外帶", "Count", 3, "Amt", 760, "TypeCount", "")
         AssertRow(g, RowOf(g, "外國"), "TblName", "包廂", "Count", 1, "Amt", 400, "TypeCount", 1, "TypeAmt", 400)
+        ' 團體, the last type, has no tables: no row, and the report still comes up.
+        Assert.Equal(RowOf(g, "外國") + 1, RowOf(g, "合計"))
         AssertRow(g, RowOf(g, "合計"), 2, 7, 3, 1400, 4, 7, 5, 1400)
         f.Close()
     End Sub

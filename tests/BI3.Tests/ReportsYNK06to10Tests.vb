@@ -28,6 +28,11 @@ Public Class ReportsYNK06to10Tests
         Assert.NotNull(g)
         Assert.Equal("麵包|24|480|44.44%|2", Cells(g, RowOf(g, "A"), 1, 5))
         Assert.Equal("蛋糕|6|600|55.56%|1", Cells(g, RowOf(g, "B"), 1, 5))
+        ' S01 marked again but its database unreachable: skipped, the same figures.
+        st.RowData(1) = "S" : st(1, 1) = "st_gone"
+        g = Click(f.cmdYNK07)
+        Assert.Equal("麵包|24|480|44.44%|2", Cells(g, RowOf(g, "A"), 1, 5))
+        Assert.Empty(Messages)
         f.Close()
     End Sub
 
