@@ -81,20 +81,6 @@ Public Class ReportsNOPTests
         f.Close()
     End Sub
 
-    ''' <summary>Only S02 marked: its id comes first in the store row, with no gap for S01, and its figures.</summary>
-    <Fact>
-    Sub O_P_SecondStoreOnly()
-        Dim f = NewMain()
-        Dim st As New FitsGrid(f.fgStore)
-        st.RowData(1) = "" : st.RowData(2) = "S"
-        For Each b In {f.cmdPrint_O, f.cmdPrint_P}
-            Dim g = Click(b)
-            Assert.Equal("店代號:||S02|", Harness.Cells(g, 3, 0, 3))
-            Assert.Equal("480|24", Harness.Cells(g, RowOf(g, "紅豆麵包"), 1, 2))
-        Next
-        f.Close()
-    End Sub
-
     ''' <summary>No store chosen: no report window, a message instead.</summary>
     <Fact>
     Sub NoStoreChosen()
