@@ -38,6 +38,19 @@ Public Class MainWindowTests
         Raise(g, "OnClick", EventArgs.Empty)
     End Sub
 
+    ''' <summary>
+    ''' Presses 存成EXCEL in v; Mono's save dialog, offering psOffered, gets psFile, and its question
+    ''' whether to replace the file gets OK.
+    ''' </summary>
+    Friend Shared Sub SaveAs(v As frmView, psOffered As String, psFile As String)
+        Answer(Of Form)(AddressOf v.cmdSaveExcel.PerformClick,
+            Sub(d)
+                d.Controls.OfType(Of ComboBox).First(Function(c) c.Text = psOffered).Text = psFile
+                Answer(Of Form)(AddressOf d.Controls.OfType(Of Button).First(Function(b) b.Text = "Save").PerformClick,
+                                Sub(q) q.Controls.OfType(Of Button).First(Function(b) b.Text = "OK").PerformClick(), Function(q) q IsNot d AndAlso q.GetType.Namespace = "System.Windows.Forms")
+            End Sub, Function(d) d.GetType.Namespace = "System.Windows.Forms")
+    End Sub
+
     ''' <summary>The cells' texts of each row of an .xls file's first sheet.</summary>
     Friend Shared Function XlsRows(psFile As String) As List(Of String())
         Using fs = IO.File.OpenRead(psFile)
@@ -146,23 +159,14 @@ Public Class MainWindowTests
         Dim f = NewMain()
         Dim sFile = IO.Path.Combine(IO.Path.GetTempPath, Guid.NewGuid.ToString("N") & ".xls"), sMsg = "", sErr = ""
         IO.File.WriteAllText(sFile, "old")
-        ' Mono's save dialog gets the file name; its question whether to replace the file gets OK.
-        Dim Save = Sub(v As frmView, psFile As String)
-                       Answer(Of Form)(AddressOf v.cmdSaveExcel.PerformClick,
-                           Sub(d)
-                               d.Controls.OfType(Of ComboBox).First(Function(c) c.Text = "每日營業統計表").Text = psFile
-                               Answer(Of Form)(AddressOf d.Controls.OfType(Of Button).First(Function(b) b.Text = "Save").PerformClick,
-                                               Sub(q) q.Controls.OfType(Of Button).First(Function(b) b.Text = "OK").PerformClick(), Function(q) q IsNot d AndAlso q.GetType.Namespace = "System.Windows.Forms")
-                           End Sub, Function(d) d.GetType.Namespace = "System.Windows.Forms")
-                   End Sub
         Answer(Of frmView)(AddressOf f.cmdPrint_A.PerformClick,
             Sub(v)
                 ' A folder that takes no files: the error is shown and the window stays up.
-                Answer(Of frmMsg)(Sub() Save(v, "/proc/bi3.xls"),
+                Answer(Of frmMsg)(Sub() SaveAs(v, "每日營業統計表", "/proc/bi3.xls"),
                     Sub(m)
                         sErr = m.txtMsg.Text : m.cmdExit.PerformClick()
                     End Sub)
-                Save(v, sFile)
+                SaveAs(v, "每日營業統計表", sFile)
                 sMsg = v.lblMsg.Text
                 v.cmdExit.PerformClick()
             End Sub)

@@ -1,5 +1,4 @@
 Imports BI3
-Imports NPOI.SS.UserModel
 
 ''' <summary>Reports N (top five per table), O (item ranking by day), P (item ranking by month).</summary>
 Public Class ReportsNOPTests
@@ -9,9 +8,9 @@ Public Class ReportsNOPTests
         Dim g = Click(f.cmdPrint_N)
         Assert.Equal("分類銷售前五名", g(1, 0).ToString)
         Dim r = RowOf(g, "外帶")
-        Assert.Equal({"紅豆麵包", "18", "360"}, {g(r, 1).ToString, g(r, 2).ToString, g(r, 3).ToString})
-        Assert.Equal({"草莓蛋糕", "4", "400"}, {g(r + 1, 1).ToString, g(r + 1, 2).ToString, g(r + 1, 3).ToString})
-        Assert.Equal({"22", "760"}, {g(r + 5, 2).ToString, g(r + 5, 3).ToString})
+        Assert.Equal("紅豆麵包|18|360", Cells(g, r, 1, 3))
+        Assert.Equal("草莓蛋糕|4|400", Cells(g, r + 1, 1, 3))
+        Assert.Equal("22|760", Cells(g, r + 5, 2, 3))
         Assert.Equal("12", g(RowOf(g, "內用"), 2).ToString)
         Assert.Equal(-1, RowOf(g, "試吃"))
         f.Close()
@@ -25,8 +24,8 @@ Public Class ReportsNOPTests
         Dim g = Click(f.cmdPrint_N)
         Dim r = RowOf(g, "內用")
         Assert.Equal("S02", g(r - 1, 4).ToString)
-        Assert.Equal({"紅豆麵包", "24", "480"}, {g(r, 4).ToString, g(r, 5).ToString, g(r, 6).ToString})
-        Assert.Equal({"30", "1,080"}, {g(r + 5, 5).ToString, g(r + 5, 6).ToString})
+        Assert.Equal("紅豆麵包|24|480", Cells(g, r, 4, 6))
+        Assert.Equal("30|1,080", Cells(g, r + 5, 5, 6))
         Assert.Equal("0", g(RowOf(g, "外帶") + 5, 6).ToString)
         f.Close()
     End Sub
@@ -35,11 +34,11 @@ Public Class ReportsNOPTests
     <Fact>
     Sub O_ByDayAmount_SavesToExcel()
         Dim f = NewMain()
-        Dim sh = SaveFromWindow(f.cmdPrint_O, IO.Path.Combine(BinDir, "nop_o.xls"))
-        Dim r = SheetRow(sh, "紅豆麵包")
-        Assert.Equal({"600", "30", "180", "200", "220", "600"}, Cells(sh, r, 1, 6))
-        Assert.Equal({"400", "4", "100", "100", "200", "400"}, Cells(sh, r + 1, 1, 6))
-        Assert.Equal({"1000", "34", "280", "300", "420", "1000"}, Cells(sh, SheetRow(sh, "合計"), 1, 6))
+        Dim rows = SaveFromWindow(f.cmdPrint_O, IO.Path.Combine(BinDir, "nop_o.xls"))
+        Dim r = rows.FindIndex(Function(x) x(0) = "紅豆麵包")
+        Assert.Equal("600|30|180|200|220|600", String.Join("|", rows(r), 1, 6))
+        Assert.Equal("400|4|100|100|200|400", String.Join("|", rows(r + 1), 1, 6))
+        Assert.Equal("1000|34|280|300|420|1000", String.Join("|", rows.Find(Function(x) x(0) = "合計"), 1, 6))
         f.Close()
     End Sub
 
@@ -51,8 +50,8 @@ Public Class ReportsNOPTests
         Dim g = Click(f.cmdPrint_O)
         Assert.Equal("[數量]", g(2, 1).ToString)
         Dim r = RowOf(g, "紅豆麵包")
-        Assert.Equal({"9", "10", "11", "0", "0", "0", "0", "1", "31"}, Enumerable.Range(3, 9).Select(Function(c) g(r, c).ToString).ToArray)
-        Assert.Equal({"1", "1", "2", "0"}, Enumerable.Range(3, 4).Select(Function(c) g(r + 1, c).ToString).ToArray)
+        Assert.Equal("9|10|11|0|0|0|0|1|31", Cells(g, r, 3, 11))
+        Assert.Equal("1|1|2|0", Cells(g, r + 1, 3, 6))
         f.Close()
     End Sub
 
@@ -60,12 +59,12 @@ Public Class ReportsNOPTests
     <Fact>
     Sub P_ByMonthAmount_SavesToExcel()
         Dim f = NewMain("2025/02/03", "2025/03/05")
-        Dim sh = SaveFromWindow(f.cmdPrint_P, IO.Path.Combine(BinDir, "nop_p.xls"))
-        Assert.Equal({"02月", "03月", "合計"}, Cells(sh, 2, 3, 5))
-        Dim r = SheetRow(sh, "紅豆麵包")
-        Assert.Equal({"620", "31", "0", "620", "620"}, Cells(sh, r, 1, 5))
-        Assert.Equal({"400", "4", "0", "400", "400"}, Cells(sh, r + 1, 1, 5))
-        Assert.Equal({"1020", "35", "0", "1020", "1020"}, Cells(sh, SheetRow(sh, "合計"), 1, 5))
+        Dim rows = SaveFromWindow(f.cmdPrint_P, IO.Path.Combine(BinDir, "nop_p.xls"))
+        Assert.Equal("02月|03月|合計", String.Join("|", rows(2), 3, 3))
+        Dim r = rows.FindIndex(Function(x) x(0) = "紅豆麵包")
+        Assert.Equal("620|31|0|620|620", String.Join("|", rows(r), 1, 5))
+        Assert.Equal("400|4|0|400|400", String.Join("|", rows(r + 1), 1, 5))
+        Assert.Equal("1020|35|0|1020|1020", String.Join("|", rows.Find(Function(x) x(0) = "合計"), 1, 5))
         f.Close()
     End Sub
 
@@ -76,8 +75,8 @@ Public Class ReportsNOPTests
         f.chkSelectALL.Checked = True
         Dim g = Click(f.cmdPrint_P)
         Dim r = RowOf(g, "紅豆麵包")
-        Assert.Equal({"1100", "55", "55", "55"}, Enumerable.Range(1, 4).Select(Function(c) g(r, c).ToString).ToArray)
-        Assert.Equal({"1000", "10", "10", "10"}, Enumerable.Range(1, 4).Select(Function(c) g(r + 1, c).ToString).ToArray)
+        Assert.Equal("1100|55|55|55", Cells(g, r, 1, 4))
+        Assert.Equal("1000|10|10|10", Cells(g, r + 1, 1, 4))
         f.Close()
     End Sub
 
@@ -96,52 +95,14 @@ Public Class ReportsNOPTests
         f.Close()
     End Sub
 
-    ''' <summary>
-    ''' Clicks the report button; in its window presses 存成EXCEL, types psFile into the save dialog
-    ''' and saves; returns the saved sheet.
-    ''' </summary>
-    Private Function SaveFromWindow(pButton As Button, psFile As String) As ISheet
+    ''' <summary>Clicks the report button; in its window saves to psFile through 存成EXCEL; returns the saved rows.</summary>
+    Private Function SaveFromWindow(pButton As Button, psFile As String) As List(Of String())
         If IO.File.Exists(psFile) Then IO.File.Delete(psFile)
-        Dim err As Exception = Nothing, busy = False
-        Dim tDlg As New Timer With {.Interval = 50}
-        AddHandler tDlg.Tick, Sub()
-                                  For Each w As Form In Application.OpenForms.Cast(Of Form).ToList
-                                      If Not w.Visible OrElse TypeOf w Is frmView OrElse TypeOf w Is frmMain Then Continue For
-                                      For Each c In w.Controls.OfType(Of ComboBox)
-                                          If c.GetType() Is GetType(ComboBox) AndAlso c.DropDownStyle <> ComboBoxStyle.DropDownList Then c.Text = psFile
-                                      Next
-                                      w.Controls.OfType(Of Button).First(Function(b) b.Text = "Save").PerformClick()
-                                  Next
-                              End Sub
-        Dim t As New Timer With {.Interval = 50}
-        AddHandler t.Tick, Sub()
-                               For Each w In Application.OpenForms.OfType(Of frmView).ToList
-                                   If Not w.Visible OrElse busy Then Continue For
-                                   busy = True : tDlg.Start()
-                                   Try
-                                       w.cmdSaveExcel.PerformClick()
-                                   Catch ex As Exception
-                                       err = ex
-                                   End Try
-                                   tDlg.Stop() : w.cmdExit.PerformClick()
-                               Next
-                           End Sub
-        t.Start() : pButton.PerformClick() : t.Stop()
-        Assert.True(busy, "no report window")
-        Assert.Null(err)
-        Using fs = IO.File.OpenRead(psFile)
-            Return New NPOI.HSSF.UserModel.HSSFWorkbook(fs).GetSheetAt(0)
-        End Using
-    End Function
-
-    Private Function Cells(sh As ISheet, piRow As Integer, piCol1 As Integer, piCol2 As Integer) As String()
-        Return Enumerable.Range(piCol1, piCol2 - piCol1 + 1).Select(Function(c) If(sh.GetRow(piRow)?.GetCell(c)?.ToString, "")).ToArray
-    End Function
-
-    Private Function SheetRow(sh As ISheet, psText As String) As Integer
-        For r = 0 To sh.LastRowNum
-            If Cells(sh, r, 0, 0)(0) = psText Then Return r
-        Next
-        Return -1
+        MainWindowTests.Answer(Of frmView)(AddressOf pButton.PerformClick,
+            Sub(v)
+                MainWindowTests.SaveAs(v, pButton.Text, psFile)
+                v.cmdExit.PerformClick()
+            End Sub)
+        Return MainWindowTests.XlsRows(psFile)
     End Function
 End Class
