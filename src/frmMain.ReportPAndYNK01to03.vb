@@ -1,12 +1,7 @@
-Imports System.Windows.Forms.Keys
-Imports C1.C1Excel
-Imports C1.Win.C1Sizer
 Imports C1.Win.C1FlexGrid
-Imports C1.Win.C1FlexGrid.Classic
 
 
 Partial Public Class frmMain
-    Inherits System.Windows.Forms.Form
 
 
     Private Sub cmdPrint_P_Click(sender As Object, e As System.EventArgs) Handles cmdPrint_P.Click

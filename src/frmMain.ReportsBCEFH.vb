@@ -1,11 +1,8 @@
 Option Strict Off
 Option Explicit On
 
-Imports C1.Win.C1FlexGrid
-Imports VB = Microsoft.VisualBasic
 
 Partial Public Class frmMain
-    Inherits System.Windows.Forms.Form
 
     Private Sub cmdPrint_B_Click(sender As Object, e As EventArgs) Handles cmdPrint_B.Click
         If CheckForm(False) = False Then Exit Sub

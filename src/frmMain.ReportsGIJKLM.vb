@@ -1,8 +1,6 @@
 Imports Microsoft.VisualBasic.ControlChars
-Imports C1.Win.C1FlexGrid
 
 Partial Public Class frmMain
-    Inherits System.Windows.Forms.Form
 
     ''' <summary>
     ''' Builds one item's quantity and amount per time slot, one column pair per chosen store, with

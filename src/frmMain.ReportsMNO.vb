@@ -1,5 +1,4 @@
 Partial Public Class frmMain
-    Inherits System.Windows.Forms.Form
 
     Private Sub CalcItemSalesTimeFiveDate(ByVal psPrintTitle As String, ByVal psItemCode As String, ByVal psItemName As String, ByVal pbCust As Boolean)
         Dim RS As FitsRS

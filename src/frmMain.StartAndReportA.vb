@@ -1,8 +1,6 @@
 Option Explicit On
-Imports System.Data.OleDb
 
 Partial Public Class frmMain
-    Inherits System.Windows.Forms.Form
 
     ''' <summary>
     ''' Parses both dates into mdDateB and mdDateE, which the report reads. An equal begin and end

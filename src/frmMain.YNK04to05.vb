@@ -1,9 +1,7 @@
 Option Strict Off
 Option Explicit On
 
-Imports ADODB
 Partial Public Class frmMain
-	Inherits System.Windows.Forms.Form
 #Region "po "
 	Private Sub cmdYNK04_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdYNK04.Click
 		'work=A04

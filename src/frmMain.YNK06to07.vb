@@ -1,5 +1,4 @@
 Partial Public Class frmMain
-    Inherits System.Windows.Forms.Form
 
     Private Sub cmdYNK07_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdYNK07.Click
         Dim frmV As frmView

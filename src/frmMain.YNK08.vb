@@ -1,5 +1,4 @@
 Partial Public Class frmMain
-    Inherits System.Windows.Forms.Form
 
     Private Sub cmdYNK08_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdYNK08.Click
         On Error GoTo ErrorHander

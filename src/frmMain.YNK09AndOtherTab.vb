@@ -1,15 +1,8 @@
 Option Strict Off
 Option Explicit On
 
-Imports System.Collections.Generic
-Imports System.Windows.Forms
-Imports System.Data.SqlClient
-Imports C1.Win.C1FlexGrid
-Imports System.Drawing.Imaging
-Imports C1.C1Excel
 
 Partial Public Class frmMain
-    Inherits System.Windows.Forms.Form
 
     Private Sub cmdYNK09_Click(sender As System.Object, e As System.EventArgs) Handles cmdYNK09.Click
         On Error GoTo ErrHandle

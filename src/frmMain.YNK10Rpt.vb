@@ -1,9 +1,4 @@
-Imports C1.Win.C1FlexGrid
-Imports ADODB
-Imports System.Data.SqlClient
-Imports C1.C1Excel
 Partial Public Class frmMain
-    Inherits System.Windows.Forms.Form
 
     ''' <summary>
     ''' Holds one report line per product. Lines come from menu items grouped by type, and each item

@@ -1,5 +1,3 @@
-Imports C1.Win.C1FlexGrid
-Imports ADODB
 Public Class frmView
     Public RPT As FitsGrid
     Private mDefRptName As String = ""

@@ -2,9 +2,6 @@ Option Strict Off
 
 Imports System.Text
 Imports System.IO
-Imports C1.Win.C1FlexGrid
-Imports C1.Win.C1Input
-Imports System.Collections.Generic
 
 Namespace My
 Partial Friend Class MyApplication
