@@ -30,8 +30,7 @@ Class App
     End Property
     Public Shared ReadOnly Property PrevInstance() As Boolean
         Get
-            Dim strName As String = EXEName
-            Dim pp() As Process = Process.GetProcessesByName(strName)
+            Dim pp() As Process = Process.GetProcessesByName(EXEName)
             ' The list includes this process, so only a second match means another copy;
             ' same-named processes from any folder count too.
             If pp.Length > 1 Then Return True

@@ -79,8 +79,6 @@ Public Class BHQ
         If rs.EOF Then Return Nothing
         sDBName = rs(0)
 
-        s1 = _storeCntStr.Replace("[DBNAME]", sDBName)
-
         Return GetStore(sDBName)
     End Function
 

@@ -40,7 +40,7 @@ Public Class fmMenuItem
 
             Dim rs, rs2 As FitsRS
             Dim iTypeNo As Integer
-            Dim typeName, strItemName, strItemCode, strComment As String
+            Dim typeName, strItemName, strItemCode As String
             rs = _cnt.Execute(strSql)
             Do While rs.EOF = False
                 iTypeNo = rs(0)
@@ -59,7 +59,6 @@ Public Class fmMenuItem
                     Do While rs2.EOF = False
                         strItemName = rs2("ItemName")
                         strItemCode = rs2("ItemCode")
-                        strComment = rs2("Remark")
                         .AddRow(strItemName & vbTab & iTypeNo)
                         ' RowData holds the item code, which is not shown in any column.
                         .RowData(.LastRow) = strItemCode

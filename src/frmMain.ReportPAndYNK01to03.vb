@@ -17,9 +17,7 @@ Partial Public Class frmMain
         Dim mrsData As FitsRS
         Dim mrsMonth As FitsRS
         Dim mProductName As String
-        Dim mProductId As String
         Dim mProductIdName As String
-        Dim vWhere As String = ""
         Dim mStoreID As String
         Dim msStoreID As String = ""
 
@@ -46,8 +44,7 @@ Partial Public Class frmMain
         ' When no store is selected, show a message and jump to L0, which restores the cursor and
         ' the button.
         If mColAdd = 0 Then
-            vWhere = _T("請選擇要查詢的分店", "")
-            frmMsg.ShowMsg(vWhere, "", False)
+            frmMsg.ShowMsg(_T("請選擇要查詢的分店", ""), "", False)
             GoTo L0
         End If
 
@@ -145,10 +142,8 @@ Partial Public Class frmMain
 
             While Not mrsData.EOF
                 mProductName = mrsData("ItemName")
-                mProductId = mProductName
-                ' The item name is used as the product ID, so one row stands for one distinct
-                ' ItemName.
-                .AddItem(mProductId)
+                ' One row stands for one distinct ItemName.
+                .AddItem(mProductName)
                 .Item(.Rows - 1, 1) = RoundFS(mrsData("SumAmt"))
                 ' The amount total is rounded with RoundFS and the quantity to one decimal,
                 ' matching the monthly cells.
@@ -241,9 +236,7 @@ L1:
         Dim frm As New frmView
 
         Dim mStoreID As String = ""
-        Dim mType As String = ""
         Dim mstrWhere As String = ""
-        Dim mColumnName As String = ""
         Dim mColumnValue As String = ""
         ' Builds the quoted, comma-joined store list for the IN clause. With select-all, every row
         ' is included.
@@ -383,9 +376,7 @@ L1:
         Dim frm As New frmView
 
         Dim mStoreID As String = ""
-        Dim mType As String = ""
         Dim mstrWhere As String = ""
-        Dim mColumnName As String = ""
         Dim mColumnValue As String = ""
         For ir As Integer = 1 To mfgStore.LastRow
             If mfgStore.RowData(ir) = "S" OrElse chkSelectALL.Checked = True Then
@@ -485,9 +476,7 @@ L1:
         Dim frm As New frmView
 
         Dim mStoreID As String = ""
-        Dim mType As String = ""
         Dim mstrWhere As String = ""
-        Dim mColumnName As String = ""
         Dim mColumnValue As String = ""
         For ir As Integer = 1 To mfgStore.LastRow
             If mfgStore.RowData(ir) = "S" OrElse chkSelectALL.Checked = True Then

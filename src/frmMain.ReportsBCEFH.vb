@@ -37,9 +37,7 @@ Partial Public Class frmMain
         row = mfgStore.Row
         ' Row 0 is the header, so only rows 1 through LastRow are stores.
         If row < 1 OrElse row > mfgStore.LastRow Then
-            Dim S1 As String
-            S1 = _T("請選擇一個分店", "")
-            frmMsg.ShowMsg(S1, "", False)
+            frmMsg.ShowMsg(_T("請選擇一個分店", ""), "", False)
             Exit Sub
         End If
 
@@ -164,8 +162,6 @@ Partial Public Class frmMain
             xRPT.Item(xRPT.LastRow, col) = xRPT.SumColumn(col, piBRow, xRPT.LastRow - 1)
         Next
 
-        xRPT = Nothing
-
         Me.Cursor = Cursors.Arrow
         xFrm.ShowDialog()
         xFrm.Close()
@@ -196,9 +192,7 @@ Partial Public Class frmMain
 
         row = mfgStore.Row
         If row < 1 OrElse row > mfgStore.LastRow Then
-            Dim S1 As String
-            S1 = _T("請選擇一個分店", "")
-            frmMsg.ShowMsg(S1, "", False)
+            frmMsg.ShowMsg(_T("請選擇一個分店", ""), "", False)
             Exit Sub
         End If
 
@@ -327,22 +321,17 @@ Partial Public Class frmMain
             End If
         Next
 
-        xRPT = Nothing
-
         Me.Cursor = Cursors.Arrow
         xFrm.ShowDialog()
         xFrm.Close()
 
     End Sub
 
-    Private Sub CalcPrintC(ByRef grid As FitsGrid, piAmtB As Integer, piAmtE As Integer, psStoreID As String, pdDateB As Date, pdDateE As Date)
+    Private Sub CalcPrintC(ByRef rptGrid As FitsGrid, piAmtB As Integer, piAmtE As Integer, psStoreID As String, pdDateB As Date, pdDateE As Date)
         Dim poRS As FitsRS
-        Dim rptGrid As FitsGrid
         Dim sSQL As String
         Dim iCount As Integer
         Dim sOpDate As String
-
-        rptGrid = grid
 
         ' An upper bound of -1 gives an open-ended "N and above" label and drops the upper limit
         ' from the query.
@@ -372,8 +361,6 @@ Partial Public Class frmMain
             rptGrid.Item(rptGrid.LastRow, "CountTotal") = Val(rptGrid.Item(rptGrid.LastRow, "CountTotal")) + iCount
             poRS.MoveNext()
         Loop
-
-        rptGrid = Nothing
 
     End Sub
 
@@ -594,7 +581,6 @@ Partial Public Class frmMain
         Next
 
         '----------------------------------
-        xRPT = Nothing
         Me.Cursor = Cursors.Arrow
 
         xFrm.ShowDialog()

@@ -12,8 +12,8 @@ Partial Public Class frmMain
         If CheckForm() = False Then Return
         Dim frmV As New frmView, liCol As Integer
         Dim liStoreCnt As Integer = 0
-        Dim liRow, i, iCol As Integer
-        Dim rs1, rs2, rs3 As FitsRS
+        Dim liRow, iCol As Integer
+        Dim rs1, rs3 As FitsRS
         ' This count must pick the same stores as the header loop below, because InitForm sizes
         ' the grid from it. Rows - 1 leaves out header row 0.
         If chkSelectALL.Checked = True Then
@@ -185,9 +185,9 @@ Partial Public Class frmMain
         Cursor = Cursors.WaitCursor
         Dim frmV As New frmView, liCol As Integer
         Dim liStoreCnt As Integer = 0
-        Dim liRow, i, iCol As Integer
+        Dim liRow, iCol As Integer
         Dim cntS As FitsConnection, liRow2 As Integer
-        Dim rs1, rs2 As FitsRS
+        Dim rs1 As FitsRS
         If chkSelectALL.Checked Then
             liStoreCnt = mfgStore.Rows - 1
         Else
@@ -227,7 +227,7 @@ Partial Public Class frmMain
             Next
             liRow2 = .LastRow + 1
             ' 先列出所有產品項目
-            Dim lsItemCode, lsItemName, lsRemark As String
+            Dim lsItemCode, lsItemName As String
             ' Only items with typeno and itemno both below 900 get a row. Sales of any other item
             ' find no row and are left out.
             vSQL = "select ItemCode , ItemName , Remark from menuItem where typeno < 900 and itemno < 900 order by typeno , itemNo  "
@@ -235,7 +235,6 @@ Partial Public Class frmMain
             While rs1.EOF = False
                 lsItemCode = rs1("ItemCode")
                 lsItemName = rs1("ItemName")
-                lsRemark = rs1("Remark")
                 .AddRow()
                 .Item(.LastRow, 0) = lsItemCode
                 .Item(.LastRow, 1) = lsItemName
@@ -245,7 +244,6 @@ Partial Public Class frmMain
             '再逐一分店統計
             Dim lsStoreID, lsStoreCnt As String
             Dim nRowQ, nRowA As Long
-            cntS = Nothing
             For iCol = 2 To .LastCol - 2
                 If iCol Mod 2 <> 1 Then
                     lsStoreID = .ColumnName(iCol)
@@ -330,7 +328,6 @@ L1:
         If CheckForm() = False Then Return
         Dim lsPrintTitle As String = Strings.Left(cmdPrint_K.Text, cmdPrint_K.Text.Length - 3)
         Dim frmV As New frmView, liCol As Integer
-        Dim i As Integer
         Dim lsStoreID As String
         ' The loop body runs at most once, for the current row. A row below 1 means no store row
         ' is selected.
@@ -392,14 +389,13 @@ L1:
                 Dim liRow2 As Integer
                 liRow2 = .LastRow + 1
                 ' 先列出所有產品項目
-                Dim rs As FitsRS, i2 As Integer, i3 As Integer
-                Dim lsItemCode, lsItemName, lsRemark, lsTotal, lsTotalAMT As String
+                Dim rs As FitsRS
+                Dim lsItemCode, lsItemName As String
                 vSQL = "select ItemCode , ItemName , Remark from menuItem where typeno < 900 and itemno < 900 order by typeno , itemNo  "
                 rs = cnt.Execute(vSQL)
                 While rs.EOF = False
                     lsItemCode = rs("ItemCode")
                     lsItemName = rs("ItemName")
-                    lsRemark = rs("Remark")
                     .AddRow()
                     .Item(.LastRow, 0) = lsItemCode
                     .Item(.LastRow, 1) = lsItemName
@@ -407,7 +403,7 @@ L1:
                 End While
 
                 .AddRow(bmBase._T("小計"))
-                Dim lsDate As String, i4 As Integer, dDate As Date
+                Dim lsDate As String
                 Dim rs2 As FitsRS
                 Dim nRowQ, nRowA As Long
                 For iCol = 2 To .LastCol - 2
@@ -473,7 +469,7 @@ L1:
     Private Sub cmdPrint_L_Click(sender As Object, e As EventArgs) Handles cmdPrint_L.Click
         If CheckForm() = False Then Return
         Dim lsPrintTitle As String = Strings.Left(cmdPrint_L.Text, cmdPrint_L.Text.Length - 3)
-        Dim frmV As New frmView, liMaxRow As Integer, liRowCount As Integer
+        Dim frmV As New frmView, liMaxRow As Integer
         Dim lsStoreID As String
         For liMaxRow = mfgStore.Row To mfgStore.Row
             If liMaxRow < 1 Then Exit For
@@ -583,7 +579,6 @@ L1:
     End Sub
 
     Private Sub txtDateE_DoubleClick(sender As Object, e As EventArgs) Handles txtDateE.DoubleClick
-        Dim lsDateTime As String
         If frmDate.PickDate("", "") Then
             txtDateE.Text = frmDate.DatePicked
         End If
@@ -597,7 +592,6 @@ L1:
     ''' box.
     ''' </summary>
     Private Sub txtDateE_Validating(sender As Object, e As System.ComponentModel.CancelEventArgs) Handles txtDateE.Validating
-        Dim ld As Date
         If txtDateE.Text.Trim = "" Then Exit Sub
 
         Dim lsDateTime As String = txtDateE.Text.Trim
@@ -611,7 +605,6 @@ L1:
     End Sub
 
     Private Sub txtDateB_DoubleClick(sender As Object, e As EventArgs) Handles txtDateB.DoubleClick
-        Dim lsDateTime As String
         If frmDate.PickDate("", "") Then
             txtDateB.Text = frmDate.DatePicked
         End If
@@ -621,7 +614,6 @@ L1:
     ''' Same rule as the end date: empty passes, an invalid date keeps focus.
     ''' </summary>
     Private Sub txtDateB_Validating(sender As Object, e As System.ComponentModel.CancelEventArgs) Handles txtDateB.Validating
-        Dim ld As Date
         If txtDateB.Text.Trim = "" Then Exit Sub
         Dim lsDateTime As String = txtDateB.Text.Trim
         If bmBase.IsDate(lsDateTime) = False Then

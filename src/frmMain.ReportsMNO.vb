@@ -49,9 +49,7 @@ Partial Public Class frmMain
             oRPT = BHQ.GetStoreByID(sStore)
 
             If oRPT Is Nothing Then
-                Dim strMsg As String
-                strMsg = _T("無法連線到分店資料庫:") & sStore
-                frmMsg.ShowMsg(strMsg)
+                frmMsg.ShowMsg(_T("無法連線到分店資料庫:") & sStore)
 
                 bmBase.WriteLog(_T("無法連線到分店資料庫:") & sStore)
                 Me.Cursor = Cursors.Default
@@ -263,7 +261,6 @@ Partial Public Class frmMain
         Dim RSD As FitsRS
         Dim oStore As FitsConnection
         Dim irow As Integer
-        Dim stMsg As String
         Dim sStore As String
         Dim iProdQty As Integer
         Dim iProdSales As Integer
@@ -345,7 +342,6 @@ Partial Public Class frmMain
                 ' A store that cannot be reached is only logged. Its three columns stay blank and
                 ' the report continues.
                 If oStore Is Nothing Then
-                    stMsg = _T("無法連線到分店資料庫:") & sStore
                     bmBase.WriteLog(_T("無法連線到分店資料庫:") & sStore)
                     GoTo NEXT_STORE
 
@@ -473,14 +469,9 @@ NEXT_STORE:
         Dim rsDay As FitsRS
         Dim ls As String
         Dim sKey As String
-        Dim sTemp As String
-        Dim vMsg As String
-        Dim vStoreid As String
         Dim iPrice As Decimal
         Dim oFormView As frmView
         Dim sItemName As String
-
-        vMsg = ""
 
 
         If Me.CheckForm(False) = False Then
@@ -498,8 +489,7 @@ NEXT_STORE:
             Next
         End If
         If iRows = 0 Then
-            vMsg = _T("請選擇要查詢的分店")
-            frmMsg.ShowMsg(vMsg)
+            frmMsg.ShowMsg(_T("請選擇要查詢的分店"))
             GoTo L0
         End If
 
@@ -582,11 +572,9 @@ NEXT_STORE:
 
             rs = FitsDB.goFC.Execute(vSQL)
             Do While rs.EOF = False
-                vStoreid = rs("ItemName")
-                sItemName = vStoreid
-                sTemp = sItemName
+                sItemName = rs("ItemName")
 
-                .AddItem(sTemp)
+                .AddItem(sItemName)
 
 
                 ' Column 1 gets the rounded amount and column 2 the quantity to one decimal.

@@ -12,9 +12,9 @@ Partial Public Class frmMain
 		Dim mstrTitle As String
 		Dim mintR As Integer
         Dim mstrStore As String
-        Dim mstrSQL, mstrSQL2 As String
+        Dim mstrSQL2 As String
 		Dim pstrStore As String
-		Dim mrs, mrsI As FitsRS
+		Dim mrs As FitsRS
         Dim mintcol, mintRow As Integer
 
 		mstrStore = ""
@@ -154,7 +154,7 @@ ehCmd:
 		Dim mstrTitle As String
 		Dim mintR As Integer
         Dim mstrStore As String
-        Dim mstrSQL, mstrSQL2 As String
+        Dim mstrSQL2 As String
         Dim mstrPOno, mstrPOterm As String
 		Dim pstrStore As String
 		Dim mrs, mrsI As FitsRS

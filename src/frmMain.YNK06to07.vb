@@ -55,7 +55,6 @@ Partial Public Class frmMain
         Dim llLYSaleAmt As Integer
 
         Dim llStoreID As String = ""
-        Dim liRows As Integer
         Dim liRow As Integer
         Dim lsStoreIDList As String = ""
         Dim laStoreid As New List(Of String)
@@ -366,7 +365,6 @@ Partial Public Class frmMain
         Next
 
         lfg.AutoSize(0, -1)
-        lfg = Nothing
 
         Cursor = Cursors.Arrow
         frmV.ShowForm()
@@ -402,7 +400,6 @@ ErrorHandler:
         Dim llCheckAmt As Integer
         Dim lsRemark As String
         Dim lsStoreID As String = ""
-        Dim liRows As Integer
         Dim liRow As Integer
         Dim lsStoreIDList As String = ""
         Dim laStoreid As New List(Of String)
@@ -428,8 +425,6 @@ ErrorHandler:
         frmV.InitForm(20, lsTitle)
         Cursor = Cursors.WaitCursor
 
-        Dim liStartRow As Integer = 0
-
         Dim lfg As FitsGrid = frmV.RPT
         With lfg
             .AddRow(lsTitle)
@@ -448,7 +443,6 @@ ErrorHandler:
         End With
 
 
-        Dim lsSQL As String
         For Each lsStoreid In laStoreid
             Dim sql As FitsConnection = BHQ.GetStore(lsStoreid, msHostIP, msHostIP2)
             ' Stores without a connection are skipped, and the report goes on with the rest.
@@ -507,7 +501,6 @@ ErrorHandler:
 
         Next
         lfg.AutoSize(0, -1)
-        lfg = Nothing
 
         Cursor = Cursors.Arrow
         frmV.ShowForm()

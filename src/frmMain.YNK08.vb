@@ -47,7 +47,6 @@ Partial Public Class frmMain
 
 
             Dim lsKey As String
-            Dim lsStoreId As String = ""
 
             Dim store As String = ""
             Dim stores As String = ""

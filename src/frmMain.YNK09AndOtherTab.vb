@@ -12,7 +12,6 @@ Partial Public Class frmMain
 
         Dim fm As New frmView
         Dim r, IDRow As Integer
-        Dim i As Integer = 0
         Dim RptTitle As String = cmdYNK09.Text
 
         fm.InitForm(10, RptTitle)
@@ -190,7 +189,6 @@ ErrHandle:
             Return
         End If
 
-        Dim iCode As Integer
         Dim lstCode As New List(Of xxCODE)
         Dim dr As FitsRS
         Dim code As xxCODE
@@ -219,8 +217,6 @@ ErrHandle:
         fm.InitForm((listStoreID.Count + 1) * 2, RptTitle)
 
         Me.Cursor = Cursors.WaitCursor
-
-        iCode = 0
 
         With fm.RPT
 
@@ -611,14 +607,9 @@ ErrHandle:
         Me.Cursor = Cursors.WaitCursor
 
         Dim fm As New frmView
-        Dim r, rowinfo As Integer
-        Dim i As Integer = 0
         Dim RptTitle As String = cmdYNK10.Text
 
         fm.InitForm(17, RptTitle)
-
-        rowinfo = 0
-        r = -1
 
         Dim YNK10 As New YNK10Rpt
 

@@ -36,7 +36,6 @@ Partial Public Class frmMain
             mList = New List(Of Prod)
             mDict = New Dictionary(Of String, Prod)
             Dim rs, rs1 As FitsRS
-            Dim sItemName As String
             Dim sTypeNo, sTypeName As String
             Dim sb() As String
             Dim arr As Prod

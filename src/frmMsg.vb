@@ -11,8 +11,6 @@ Public Class frmMsg
     ''' </summary>
     Public Sub ShowGO(ByVal psMsg As String, Optional ByVal psTitle As String = "", Optional ByVal piWaitTime As Integer = 7)
         On Error GoTo L1
-        Dim fs_FuncName As String = ""
-        Dim fs_Caption As String = ""
 
         txtMsg.Text = psMsg
         If psTitle = "" Then
@@ -71,8 +69,6 @@ L1:     Call ErrorProc("ShowGO")
     ''' </summary>
     Public Function ShowMsg(ByVal psMsg As String, Optional ByVal psTitle As String = "", Optional ByVal pbReturn As Boolean = False) As Boolean
         On Error GoTo L2
-        Dim fs_FuncName As String = ""
-        Dim fs_Caption As String = ""
         ShowMsg = False
 
         ' ShowDialog throws on a form that is already visible, so a notice still open from ShowGO
@@ -115,8 +111,6 @@ L2:     Call ErrorSave("ShowMsg", "")
     ''' </summary>
     Public Sub ShowMsgLF(ByVal psMsg As String, ByVal piTimeOut As Integer, Optional ByVal pbMustWait As Boolean = False)
         On Error GoTo L1
-        Dim fs_FuncName As String = ""
-        Dim fs_Caption As String = ""
         EndNotice()
         txtMsg.Font = New Font("新細明體", 28, FontStyle.Bold)
 
@@ -150,8 +144,6 @@ L1:     Call ErrorProc("ShowMsgLF")
     ''' </summary>
     Public Function ShowMsg(ByVal psMsg As String, ByVal piTimeOut As Integer, Optional ByVal pbMustWait As Boolean = False) As Boolean
         On Error GoTo L1
-        Dim fs_FuncName As String = ""
-        Dim fs_Caption As String = ""
         ShowMsg = False
         EndNotice()
 
