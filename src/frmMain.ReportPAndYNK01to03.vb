@@ -10,7 +10,7 @@ Partial Public Class frmMain
         Dim mdDate As Date
         Dim mdDate2 As Date
         Dim mdDate3 As Date
-        Dim mmPrice As Decimal
+        Dim mmValue As Decimal
 
         Dim fForm As frmView
         Dim ir As Integer, iC As Integer
@@ -18,7 +18,7 @@ Partial Public Class frmMain
         Dim mrsMonth As FitsRS
         Dim mProductName As String
         Dim mProductIdName As String
-        Dim mStoreID As String
+        Dim mStoreList As String
         Dim msStoreID As String = ""
 
         Dim mColumn As Integer
@@ -30,7 +30,7 @@ Partial Public Class frmMain
 
         ' Counts the selected stores. With select-all, every grid row except header row 0 counts.
         mColAdd = 0
-        mStoreID = ""
+        mStoreList = ""
         If chkSelectALL.Checked Then
             mColAdd = mfgStore.Rows - 1
         Else
@@ -53,12 +53,12 @@ Partial Public Class frmMain
             ' The same selection rule as the count above. The list is used in the SQL IN clauses,
             ' so it must stay non-empty.
             If chkSelectALL.Checked OrElse mfgStore.RowData(mRow) = "S" Then
-                If mStoreID <> "" Then
-                    mStoreID = mStoreID & ","
+                If mStoreList <> "" Then
+                    mStoreList = mStoreList & ","
                 End If
                 ' Column 0 holds the store ID. Each ID is quoted and the IDs are joined with
                 ' commas, for example 'A01','A02'.
-                mStoreID = mStoreID & QuotStr(mfgStore.Item(mRow, 0), False)
+                mStoreList = mStoreList & QuotStr(mfgStore.Item(mRow, 0), False)
             End If
         Next
 
@@ -125,7 +125,7 @@ Partial Public Class frmMain
                 vSQL = vSQL & " And Price >= 0 "
             End If
 
-            vSQL = vSQL & "  and storeid in ( " & mStoreID & ")"
+            vSQL = vSQL & "  and storeid in ( " & mStoreList & ")"
             vSQL = vSQL & " GROUP BY ItemName "
 
             If optAmt.Checked Then
@@ -161,22 +161,22 @@ Partial Public Class frmMain
                     If chkNoCalcByZero.Checked Then vSQL = vSQL & " And Price > 0 " Else vSQL = vSQL & " And Price >= 0 "
                     vSQL = vSQL & " And ItemName = " & QuotStr(mProductName, False)
 
-                    vSQL = vSQL & "  and storeid in ( " & mStoreID & ")"
+                    vSQL = vSQL & "  and storeid in ( " & mStoreList & ")"
                     mrsMonth = goFC.Execute(vSQL, 0)
                     ' An empty result counts as zero for that month.
                     If mrsMonth.EOF Then
-                        mmPrice = 0
+                        mmValue = 0
                     Else
                         If optAmt.Checked Then
-                            mmPrice = mrsMonth("SumAmt")
+                            mmValue = mrsMonth("SumAmt")
                         Else
-                            mmPrice = mrsMonth("SumQty")
+                            mmValue = mrsMonth("SumQty")
                         End If
                     End If
                     If optAmt.Checked Then
-                        .Item(.Rows - 1, iC) = RoundFS(mmPrice)
+                        .Item(.Rows - 1, iC) = RoundFS(mmValue)
                     Else
-                        .Item(.Rows - 1, iC) = Math.Round(mmPrice, 1)
+                        .Item(.Rows - 1, iC) = Math.Round(mmValue, 1)
                     End If
                     mdDate3 = mdDate3.AddMonths(1)
                     iC = iC + 1
@@ -295,12 +295,12 @@ L1:
             Do While mdrs.EOF = False
                 .AddRow("")
 
-                For [iF] As Integer = 0 To 7
+                For iCol As Integer = 0 To 7
                     Dim mField As String
 
                     ' ColNames entries are used as recordset field names, so each entry must match
                     ' a selected column name.
-                    mField = .ColumnName([iF])
+                    mField = .ColumnName(iCol)
                     mColumnValue = mdrs(mField)
 
 
@@ -342,7 +342,7 @@ L1:
                         End Select
                     End If
 
-                    .Item(.LastRow, [iF]) = mColumnValue
+                    .Item(.LastRow, iCol) = mColumnValue
                 Next
 
                 mdrs.MoveNext()
@@ -430,10 +430,10 @@ L1:
             Do While mdrs.EOF = False
                 .AddRow("")
 
-                For [iF] As Integer = 0 To 2
+                For iCol As Integer = 0 To 2
                     Dim mField As String
 
-                    mField = .ColumnName([iF])
+                    mField = .ColumnName(iCol)
                     mColumnValue = mdrs(mField)
 
 
@@ -442,7 +442,7 @@ L1:
                     End If
 
 
-                    .Item(.LastRow, [iF]) = mColumnValue
+                    .Item(.LastRow, iCol) = mColumnValue
                 Next
 
                 mdrs.MoveNext()

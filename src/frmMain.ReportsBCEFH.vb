@@ -14,7 +14,7 @@ Partial Public Class frmMain
         Dim sSQL As String
         Dim xRPT As FitsGrid
         Dim col As Integer
-        Dim piBRow As Integer
+        Dim iBRow As Integer
         Dim liRow As Integer
         Dim row As Integer
         Dim sStoreID As String
@@ -120,9 +120,9 @@ Partial Public Class frmMain
         sSQL = sSQL & " order by rpttimename "
         poRS = cnt.Execute(sSQL)
 
-        ' The next AddRow lands at index Rows, so piBRow is the first time-slot row. The total row
+        ' The next AddRow lands at index Rows, so iBRow is the first time-slot row. The total row
         ' sums from here.
-        piBRow = xRPT.Rows
+        iBRow = xRPT.Rows
         Do While poRS.EOF = False
             sRptTimeName = poRS(0)
             xRPT.AddRow(sRptTimeName)
@@ -159,7 +159,7 @@ Partial Public Class frmMain
 
         For col = 1 To xRPT.LastCol
             '每一行計算合計
-            xRPT.Item(xRPT.LastRow, col) = xRPT.SumColumn(col, piBRow, xRPT.LastRow - 1)
+            xRPT.Item(xRPT.LastRow, col) = xRPT.SumColumn(col, iBRow, xRPT.LastRow - 1)
         Next
 
         Me.Cursor = Cursors.Arrow
@@ -182,7 +182,7 @@ Partial Public Class frmMain
         Dim dRate As Decimal
         Dim iAGR As Integer
         Dim iCount2 As Integer
-        Dim piBRow As Integer
+        Dim iBRow As Integer
         Dim xRPT As FitsGrid
 
         iCount = DateDiff("d", mdDateB, mdDateE) + 1
@@ -244,7 +244,7 @@ Partial Public Class frmMain
             End If
         Next
         '-----------------------------
-        piBRow = xRPT.Rows
+        iBRow = xRPT.Rows
 
         ' Bands are added as rows in call order, and both bounds are inclusive (0-50, then 51-100,
         ' and so on). The last call passes -1 for the upper bound, which means no limit.
@@ -287,7 +287,7 @@ Partial Public Class frmMain
         For col = 1 To xRPT.LastCol
             If col Mod 2 = 1 Then
                 '每一行計算合計
-                xRPT.Item(xRPT.LastRow, col) = xRPT.SumColumn(col, piBRow, xRPT.LastRow - 1)
+                xRPT.Item(xRPT.LastRow, col) = xRPT.SumColumn(col, iBRow, xRPT.LastRow - 1)
             Else
                 ' The share column of the total row is always the fixed text 100%.
                 xRPT.Item(xRPT.LastRow, col) = "100%"
@@ -301,7 +301,7 @@ Partial Public Class frmMain
                 ' The total row must already hold each count column's sum, because every band's
                 ' share is divided by the total in column col - 1.
                 iAGR = CInt(Val(xRPT.Item(xRPT.LastRow, col - 1)))
-                For row = piBRow To xRPT.LastRow - 1
+                For row = iBRow To xRPT.LastRow - 1
                     dRate = 0
                     ' A day with no bills has a zero total, so every band shows 0.00% rather than
                     ' dividing by zero.
@@ -400,12 +400,12 @@ Partial Public Class frmMain
     Private Sub cmdSelectItem_Click(sender As Object, e As EventArgs) Handles cmdSelectItem.Click, cmdSelectItem2.Click
         Dim b As C1.Win.C1Input.C1Button
         Dim sItemName As String
-        Dim iCode As Integer
+        Dim iTypeNo As Integer
 
         Me.Cursor = Cursors.WaitCursor
 
         sItemName = ""
-        If fmMenuItem.showForm(cnt, sItemName, iCode) Then
+        If fmMenuItem.showForm(cnt, sItemName, iTypeNo) Then
             b = TryCast(sender, C1.Win.C1Input.C1Button)
 
             ' Both select buttons share this handler. The sender's name decides which item box
@@ -438,7 +438,7 @@ Partial Public Class frmMain
         ' The check is made here so that both single-item reports, the plain one and the
         ' member-only one, are checked.
         If CheckForm(False) = False Then Exit Sub
-        Dim X As FitsConnection = Nothing
+        Dim oStore As FitsConnection = Nothing
         Dim xFrm As New frmView
         Dim iCount As Integer
         Dim iRow As Integer
@@ -528,27 +528,27 @@ Partial Public Class frmMain
 
                 ' If a store can't be reached, it is logged and skipped. Its columns and subtotal
                 ' stay empty while the other stores still run.
-                X = BHQ.GetStoreByID(sStoreID)
-                If X Is Nothing Then
+                oStore = BHQ.GetStoreByID(sStoreID)
+                If oStore Is Nothing Then
                     WriteLog(_T("無法連線到分店資料庫:", "") & sStoreID)
                     Continue For
                 End If
                 vSQL = "Select opdate , sum(qty) as sumQty , sum(amt) as sumAmt from orderi "
                 vSQL = vSQL & " where itemname =  " & QuotStr(psItemName, False)
-                vSQL = vSQL & " and opdate >= " & X.QuotDate(mdDateB)
-                vSQL = vSQL & " and opdate <= " & X.QuotDate(mdDateE)
+                vSQL = vSQL & " and opdate >= " & oStore.QuotDate(mdDateB)
+                vSQL = vSQL & " and opdate <= " & oStore.QuotDate(mdDateE)
                 ' For member-only figures, only order lines whose refcheckno is a bill with a
                 ' non-empty vipno in the date range are counted.
                 If pbCust Then
                     vSQL = vSQL & " and refcheckno in ( "
                     vSQL = vSQL & " select distinct checkno from ocheck "
-                    vSQL = vSQL & " where opdate >= " & X.QuotDate(mdDateB)
-                    vSQL = vSQL & " and opdate <= " & X.QuotDate(mdDateE)
+                    vSQL = vSQL & " where opdate >= " & oStore.QuotDate(mdDateB)
+                    vSQL = vSQL & " and opdate <= " & oStore.QuotDate(mdDateE)
                     vSQL = vSQL & " and vipno <> '' "
                     vSQL = vSQL & " )"
                 End If
                 vSQL = vSQL & " group by opdate  "
-                poRS = X.Execute(vSQL)
+                poRS = oStore.Execute(vSQL)
 
                 Do While poRS.EOF = False
                     sOpDate = poRS(0)

@@ -10,7 +10,7 @@ Partial Public Class frmMain
     Private Sub CalcItemSalesTime(ByVal psPrintTitle As String, ByVal psItemCode As String, _
                                   ByVal psItemName As String, ByVal pbCust As Boolean)
         If CheckForm() = False Then Return
-        Dim frmV As New frmView, liCol As Integer
+        Dim frmV As New frmView, liStoreRow As Integer
         Dim liStoreCnt As Integer = 0
         Dim liRow, iCol As Integer
         Dim rs1, rs3 As FitsRS
@@ -19,8 +19,8 @@ Partial Public Class frmMain
         If chkSelectALL.Checked = True Then
             liStoreCnt = mfgStore.Rows - 1
         Else
-            For liCol = 1 To mfgStore.LastRow
-                If mfgStore.RowData(liCol) = "S" Then
+            For liStoreRow = 1 To mfgStore.LastRow
+                If mfgStore.RowData(liStoreRow) = "S" Then
                     liStoreCnt = liStoreCnt + 1
                 End If
             Next
@@ -38,12 +38,12 @@ Partial Public Class frmMain
             .AddRow()
             .AddRow()
             iCol = 2
-            For liCol = 1 To mfgStore.LastRow
-                If mfgStore.RowData(liCol) = "S" OrElse chkSelectALL.Checked = True Then
-                    .Item(.LastRow, iCol) = mfgStore.Item(liCol, 0)
+            For liStoreRow = 1 To mfgStore.LastRow
+                If mfgStore.RowData(liStoreRow) = "S" OrElse chkSelectALL.Checked = True Then
+                    .Item(.LastRow, iCol) = mfgStore.Item(liStoreRow, 0)
                     ' The store ID is kept as the column name and read back in the query loop to
                     ' pick the store connection, so it must stay the raw ID.
-                    .ColumnName(iCol) = mfgStore.Item(liCol, 0)
+                    .ColumnName(iCol) = mfgStore.Item(liStoreRow, 0)
                     iCol = iCol + 2
                 End If
             Next
@@ -183,7 +183,7 @@ Partial Public Class frmMain
         On Error GoTo L1
         If CheckForm() = False Then Return
         Cursor = Cursors.WaitCursor
-        Dim frmV As New frmView, liCol As Integer
+        Dim frmV As New frmView, liStoreRow As Integer
         Dim liStoreCnt As Integer = 0
         Dim liRow, iCol As Integer
         Dim cntS As FitsConnection, liRow2 As Integer
@@ -191,8 +191,8 @@ Partial Public Class frmMain
         If chkSelectALL.Checked Then
             liStoreCnt = mfgStore.Rows - 1
         Else
-            For liCol = 1 To mfgStore.LastRow
-                If mfgStore.RowData(liCol) = "S" Then
+            For liStoreRow = 1 To mfgStore.LastRow
+                If mfgStore.RowData(liStoreRow) = "S" Then
                     liStoreCnt = liStoreCnt + 1
                 End If
             Next
@@ -205,10 +205,10 @@ Partial Public Class frmMain
             .AddRow()
             .AddRow()
             iCol = 2
-            For liCol = 1 To mfgStore.LastRow
-                If mfgStore.RowData(liCol) = "S" OrElse chkSelectALL.Checked Then
-                    .Item(.LastRow, iCol) = mfgStore.Item(liCol, 0)
-                    .ColumnName(iCol) = mfgStore.Item(liCol, 0)
+            For liStoreRow = 1 To mfgStore.LastRow
+                If mfgStore.RowData(liStoreRow) = "S" OrElse chkSelectALL.Checked Then
+                    .Item(.LastRow, iCol) = mfgStore.Item(liStoreRow, 0)
+                    .ColumnName(iCol) = mfgStore.Item(liStoreRow, 0)
                     iCol = iCol + 2
                 End If
             Next
@@ -247,7 +247,7 @@ Partial Public Class frmMain
             For iCol = 2 To .LastCol - 2
                 If iCol Mod 2 <> 1 Then
                     lsStoreID = .ColumnName(iCol)
-                    lsStoreCnt = BHQ.GetStoreStoreCntStr(lsStoreID)
+                    lsStoreCnt = BHQ.GetStoreCntStr(lsStoreID)
                     cntS = New FitsConnection(lsStoreCnt)
                     If cntS.Open <> True Then
                         bmBase.WriteLog(bmBase._T("無法連線到分店資料庫:") & lsStoreID & "-" & lsStoreCnt)
@@ -327,14 +327,14 @@ L1:
     Private Sub cmdPrint_K_Click(sender As Object, e As EventArgs) Handles cmdPrint_K.Click
         If CheckForm() = False Then Return
         Dim lsPrintTitle As String = Strings.Left(cmdPrint_K.Text, cmdPrint_K.Text.Length - 3)
-        Dim frmV As New frmView, liCol As Integer
+        Dim frmV As New frmView, liStoreRow As Integer
         Dim lsStoreID As String
         ' The loop body runs at most once, for the current row. A row below 1 means no store row
         ' is selected.
-        For liCol = mfgStore.Row To mfgStore.Row
-            If liCol < 1 Then Exit For
-            If liCol > mfgStore.Row Then Exit For
-            lsStoreID = mfgStore.Item(liCol, "StoreID")
+        For liStoreRow = mfgStore.Row To mfgStore.Row
+            If liStoreRow < 1 Then Exit For
+            If liStoreRow > mfgStore.Row Then Exit For
+            lsStoreID = mfgStore.Item(liStoreRow, "StoreID")
             '先計算日數
             Dim dd As Date = mdDateB, iD As Integer = 0
             ' iD counts the matching dates and sizes the grid. A 14-day range holds each weekday
@@ -469,13 +469,13 @@ L1:
     Private Sub cmdPrint_L_Click(sender As Object, e As EventArgs) Handles cmdPrint_L.Click
         If CheckForm() = False Then Return
         Dim lsPrintTitle As String = Strings.Left(cmdPrint_L.Text, cmdPrint_L.Text.Length - 3)
-        Dim frmV As New frmView, liMaxRow As Integer
+        Dim frmV As New frmView, liStoreRow As Integer
         Dim lsStoreID As String
-        For liMaxRow = mfgStore.Row To mfgStore.Row
-            If liMaxRow < 1 Then Exit For
-            If liMaxRow > mfgStore.Row Then Exit For
+        For liStoreRow = mfgStore.Row To mfgStore.Row
+            If liStoreRow < 1 Then Exit For
+            If liStoreRow > mfgStore.Row Then Exit For
             Cursor = Cursors.WaitCursor
-            lsStoreID = mfgStore.Item(liMaxRow, "StoreID")
+            lsStoreID = mfgStore.Item(liStoreRow, "StoreID")
             Dim cntS As FitsConnection
             cntS = BHQ.GetStoreByID(lsStoreID)
             If cntS Is Nothing Then

@@ -2,10 +2,10 @@ Partial Public Class frmMain
 
     Private Sub CalcItemSalesTimeFiveDate(ByVal psPrintTitle As String, ByVal psItemCode As String, ByVal psItemName As String, ByVal pbCust As Boolean)
         Dim RS As FitsRS
-        Dim oRPT As FitsConnection
+        Dim oStore As FitsConnection
         Dim irow As Integer
         Dim ID1 As Integer
-        Dim [datE] As Date
+        Dim dDay As Date
 
         Dim sTimeB As String
         Dim sTimeE As String
@@ -15,7 +15,7 @@ Partial Public Class frmMain
 
         Dim iCol As Integer
         Dim iLastRowB As Integer
-        Dim ivCUST As Integer
+        Dim ivQty As Integer
         Dim ivAMT As Integer
         Dim lSum As Long
 
@@ -46,9 +46,9 @@ Partial Public Class frmMain
             Dim sStore As String
 
             sStore = mfgStore.Item(mfgStore.Row, 0)
-            oRPT = BHQ.GetStoreByID(sStore)
+            oStore = BHQ.GetStoreByID(sStore)
 
-            If oRPT Is Nothing Then
+            If oStore Is Nothing Then
                 frmMsg.ShowMsg(_T("無法連線到分店資料庫:") & sStore)
 
                 bmBase.WriteLog(_T("無法連線到分店資料庫:") & sStore)
@@ -80,31 +80,31 @@ Partial Public Class frmMain
             .AddRow("")
             ' The reference day comes from txtDateB; the other four days are 1, 2, 7 and 14 days
             ' earlier.
-            [datE] = CVDate(txtDateB.Text)
+            dDay = CVDate(txtDateB.Text)
 
-            dateWk = [datE]
+            dateWk = dDay
             strDate = Format(dateWk, "MM/dd") & "(" & CWeekDay(dateWk) & ")"
             .Item(.LastRow, 2) = strDate
             ' ColData keeps the full date of each even column. The query loop reads it back with
             ' CDate, so this format must stay one that CDate can parse.
             .ColData(2) = Format(dateWk, "yyyy/MM/dd")
 
-            dateWk = [datE].AddDays(-1)
+            dateWk = dDay.AddDays(-1)
             strDate = Format(dateWk, "MM/dd") & "(" & CWeekDay(dateWk) & ")"
             .Item(.LastRow, 4) = strDate
             .ColData(4) = Format(dateWk, "yyyy/MM/dd")
 
-            dateWk = [datE].AddDays(-2)
+            dateWk = dDay.AddDays(-2)
             strDate = Format(dateWk, "MM/dd") & "(" & CWeekDay(dateWk) & ")"
             .Item(.LastRow, 6) = strDate
             .ColData(6) = Format(dateWk, "yyyy/MM/dd")
 
-            dateWk = [datE].AddDays(-7)
+            dateWk = dDay.AddDays(-7)
             strDate = Format(dateWk, "MM/dd") & "(" & CWeekDay(dateWk) & ")"
             .Item(.LastRow, 8) = strDate
             .ColData(8) = Format(dateWk, "yyyy/MM/dd")
 
-            dateWk = [datE].AddDays(-14)
+            dateWk = dDay.AddDays(-14)
             strDate = Format(dateWk, "MM/dd") & "(" & CWeekDay(dateWk) & ")"
             .Item(.LastRow, 10) = strDate
             .ColData(10) = Format(dateWk, "yyyy/MM/dd")
@@ -142,7 +142,7 @@ Partial Public Class frmMain
             For iCol = 2 To .LastCol - 1
                 If iCol Mod 2 <> 1 Then
 
-                    [datE] = CDate(.ColData(iCol))
+                    dDay = CDate(.ColData(iCol))
 
                     ' Rows iLastRowB to LastRow - 1 are the time slots; the subtotal row at
                     ' LastRow is left out of the sums.
@@ -159,7 +159,7 @@ Partial Public Class frmMain
                         If pbCust = True Then
                             vSQL = vSQL & " and refcheckno in ( "
                             vSQL = vSQL & " select distinct checkno from ocheck "
-                            vSQL = vSQL & " where opdate = " & oRPT.QuotDate([datE])
+                            vSQL = vSQL & " where opdate = " & oStore.QuotDate(dDay)
                             vSQL = vSQL & " and BillTime >= " & QuotStr(sTimeB)
                             vSQL = vSQL & " and BillTime <= " & QuotStr(sTimeE)
                             vSQL = vSQL & " and vipno <> '' "
@@ -169,26 +169,26 @@ Partial Public Class frmMain
 
                             vSQL = vSQL & " and refcheckno in ( "
                             vSQL = vSQL & " select distinct checkno from ocheck "
-                            vSQL = vSQL & " where opdate = " & oRPT.QuotDate([datE])
+                            vSQL = vSQL & " where opdate = " & oStore.QuotDate(dDay)
                             vSQL = vSQL & " and BillTime >= " & QuotStr(sTimeB)
                             vSQL = vSQL & " and BillTime <= " & QuotStr(sTimeE)
                             vSQL = vSQL & " )"
                         End If
 
 
-                        rs2 = oRPT.Execute(vSQL)
-                        ivCUST = 0
+                        rs2 = oStore.Execute(vSQL)
+                        ivQty = 0
                         ivAMT = 0
 
                         ' With no result row, both cells stay 0. Math.Round rounds halves to even,
                         ' so 2.5 becomes 2.
                         If rs2.EOF = False Then
-                            ivCUST = Math.Round(Val(rs2("sumQty")))
+                            ivQty = Math.Round(Val(rs2("sumQty")))
                             ivAMT = Math.Round(Val(rs2("sumAmt")))
                         End If
 
 
-                        .Item(ID1, iCol) = ivCUST
+                        .Item(ID1, iCol) = ivQty
                         .Item(ID1, iCol + 1) = ivAMT
 
                     Next
@@ -240,7 +240,7 @@ Partial Public Class frmMain
             Next
 
         End With
-        oRPT.Close()
+        oStore.Close()
 
         Me.Cursor = Cursors.Arrow
 
@@ -469,7 +469,7 @@ NEXT_STORE:
         Dim rsDay As FitsRS
         Dim ls As String
         Dim sKey As String
-        Dim iPrice As Decimal
+        Dim dValue As Decimal
         Dim oFormView As frmView
         Dim sItemName As String
 
@@ -598,18 +598,18 @@ NEXT_STORE:
 
                     rsDay = FitsDB.goFC.Execute(vSQL)
                     If rsDay.EOF Then
-                        iPrice = 0
+                        dValue = 0
                     Else
                         If optAmt.Checked Then
-                            iPrice = rsDay("SumAmt")
+                            dValue = rsDay("SumAmt")
                         Else
-                            iPrice = rsDay("SumQty")
+                            dValue = rsDay("SumQty")
                         End If
                     End If
                     If optAmt.Checked Then
-                        .Item(.Rows - 1, iy) = bmBase.RoundFS(iPrice)
+                        .Item(.Rows - 1, iy) = bmBase.RoundFS(dValue)
                     Else
-                        .Item(.Rows - 1, iy) = Math.Round(iPrice)
+                        .Item(.Rows - 1, iy) = Math.Round(dValue)
                     End If
                     OneDate = OneDate.AddDays(1)
                     iy = iy + 1

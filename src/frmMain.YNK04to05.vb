@@ -15,7 +15,7 @@ Partial Public Class frmMain
         Dim mstrSQL2 As String
 		Dim pstrStore As String
 		Dim mrs As FitsRS
-        Dim mintcol, mintRow As Integer
+        Dim mintCol As Integer
 
 		mstrStore = ""
 		mstrSQL2 = ""
@@ -75,8 +75,8 @@ Partial Public Class frmMain
 				.AddRow("")
 				' The fixed bound 0 To 7 must match the eight names in ColNames and the
 				' InitForm(8) call, and each name must be a column returned by the po_H query.
-				For mintRow = 0 To 7
-                    Dim colName As String = .ColumnName(mintRow)
+				For mintCol = 0 To 7
+                    Dim colName As String = .ColumnName(mintCol)
                     Dim temp As String = mrs.Item(colName)
 
                     If colName.ToLower() = "shipterm" Then
@@ -119,9 +119,9 @@ Partial Public Class frmMain
 						temp = ValFS(temp)
 					End If
 
-                    .Item(.LastRow, mintRow) = temp
+                    .Item(.LastRow, mintCol) = temp
 
-				Next mintRow
+				Next mintCol
 
 				mrs.MoveNext()
 			Loop
@@ -158,7 +158,7 @@ ehCmd:
         Dim mstrPOno, mstrPOterm As String
 		Dim pstrStore As String
 		Dim mrs, mrsI As FitsRS
-        Dim mintcol, mintRow As Integer
+        Dim mintCol As Integer
 		Dim mstrColName, mstrValue As String
 
 		mstrStore = ""
@@ -226,8 +226,8 @@ ehCmd:
 				mrsI = cnt.Execute(mstrSQL2, 0)
 				Do While Not mrsI.EOF
 					.AddRow("")
-					For mintRow = 0 To .LastCol
-						mstrColName = .ColumnName(mintRow)
+					For mintCol = 0 To .LastCol
+						mstrColName = .ColumnName(mintCol)
 						mstrValue = ""
 						' This comparison is case-sensitive, so it matches only because ColNames
 						' spells shipterm in lower case; every other column is read from po_I by
@@ -242,8 +242,8 @@ ehCmd:
 							mstrValue = ValFS(mstrValue)
 						End If
 
-						.Item(.LastRow, mintRow) = mstrValue
-					Next mintRow
+						.Item(.LastRow, mintCol) = mstrValue
+					Next mintCol
 
 					mrsI.MoveNext()
 				Loop

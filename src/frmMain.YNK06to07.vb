@@ -54,7 +54,6 @@ Partial Public Class frmMain
         Dim llLYSaleQty As Integer
         Dim llLYSaleAmt As Integer
 
-        Dim llStoreID As String = ""
         Dim liRow As Integer
         Dim lsStoreIDList As String = ""
         Dim laStoreid As New List(Of String)
@@ -62,11 +61,11 @@ Partial Public Class frmMain
         ' takes every row.
         For liRow = 1 To mfgStore.LastRow
             If mfgStore.RowData(liRow) = "S" OrElse chkSelectALL.Checked Then
-                llStoreID = mfgStore(liRow, 0)
+                lsStoreID = mfgStore(liRow, 0)
                 If lsStoreIDList <> "" Then
                     lsStoreIDList &= ","
                 End If
-                lsStoreIDList &= QuotStr(llStoreID)
+                lsStoreIDList &= QuotStr(lsStoreID)
                 laStoreid.Add(mfgStore(liRow, 1))
             End If
         Next liRow
@@ -303,9 +302,9 @@ Partial Public Class frmMain
         For liRowLoop As Integer = 0 To UBound(lSaleAmt)
             For liColLoop As Integer = liRowLoop To UBound(lSaleAmt)
                 If lSaleAmt(liRowLoop) < lSaleAmt(liColLoop) Then
-                    Dim lsTemp As Int64 = lSaleAmt(liRowLoop)
+                    Dim llTemp As Int64 = lSaleAmt(liRowLoop)
                     lSaleAmt(liRowLoop) = lSaleAmt(liColLoop)
-                    lSaleAmt(liColLoop) = lsTemp
+                    lSaleAmt(liColLoop) = llTemp
                 End If
             Next
         Next
@@ -444,20 +443,20 @@ ErrorHandler:
 
 
         For Each lsStoreid In laStoreid
-            Dim sql As FitsConnection = BHQ.GetStore(lsStoreid, msHostIP, msHostIP2)
+            Dim lcnStore As FitsConnection = BHQ.GetStore(lsStoreid, msHostIP, msHostIP2)
             ' Stores without a connection are skipped, and the report goes on with the rest.
-            If sql Is Nothing Then
+            If lcnStore Is Nothing Then
                 Continue For
             End If
 
             '以下查暫收存入金
-            sql.SQL = "select StoreID , opdate , checkno , checkamt , remark from ocheck " & _
-                    " where opdate >= " & sql.QuotDate(lsBDate) & _
-                    "   and opdate <= " & sql.QuotDate(lsEDate) & _
+            lcnStore.SQL = "select StoreID , opdate , checkno , checkamt , remark from ocheck " & _
+                    " where opdate >= " & lcnStore.QuotDate(lsBDate) & _
+                    "   and opdate <= " & lcnStore.QuotDate(lsEDate) & _
                     "  and paytype = '4'  order by opdate , checkno  "
             'Paytype '4'
             '將訂單訂金帳單號碼與orderi.refcheckno比對對到取出remark 再組字串
-            Dim lrs As FitsRS = sql.Execute
+            Dim lrs As FitsRS = lcnStore.Execute
             While (Not lrs.EOF)
                 lsOpDate = "" & lrs!OPDate
                 lsCheckNo = "" & lrs!CheckNO
@@ -466,9 +465,9 @@ ErrorHandler:
                 lsStoreID = "" & lrs!StoreID
                 Dim lrsRemark As FitsRS
                 ' Finds the deposit order lines tied to this payment by its check number.
-                sql.SQL = ("select remark from orderi " & " where refcheckno = " & QuotStr(lsCheckNo) & _
+                lcnStore.SQL = ("select remark from orderi " & " where refcheckno = " & QuotStr(lsCheckNo) & _
                     "   and itemname = '訂單訂金' ")
-                lrsRemark = sql.Execute
+                lrsRemark = lcnStore.Execute
 
                 Dim lsRemarkTemp As String
                 Dim lsRemarkStr As String = ""

@@ -1,9 +1,9 @@
 Partial Public Class frmMain
 
     Private Sub cmdYNK08_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdYNK08.Click
-        On Error GoTo ErrorHander
+        On Error GoTo ErrorHandler
 
-        Dim lo暫存 As frmView
+        Dim loView As frmView
         Dim lsDateB As String = Me.txtDateB.Text.Trim
         Dim lsDateE As String = Me.txtDateE.Text.Trim
         ' Both the start date and the end date must be given before anything is queried.
@@ -77,8 +77,8 @@ Partial Public Class frmMain
 
             Dim title As String = Me.cmdYNK08.Text
 
-            lo暫存 = New frmView()
-            lo暫存.InitForm( _
+            loView = New frmView()
+            loView.InitForm( _
              20, title)
 
             Me.Cursor = Cursors.WaitCursor
@@ -97,7 +97,7 @@ Partial Public Class frmMain
             refKPDesp.Add("LYSaleAmt")
 
             Dim 起始列 As Integer = 0
-            With lo暫存.RPT
+            With loView.RPT
                 .AddRow(title)
                 .AddRow(_T("統計日期:") + vbTab + txtDateB.Text + "-" + txtDateE.Text)
                 .AddRow("")
@@ -152,7 +152,7 @@ Partial Public Class frmMain
                 '列印 商品分類
                 cnt.SQL = "select * from xxcode where upper(codetype) = 'KPTYPE' order by code"
 
-                Dim r程式別 As FitsRS = cnt.Execute()
+                Dim r類別 As FitsRS = cnt.Execute()
                 Dim li商品列 As Integer = 0
                 lsKey = ""
 
@@ -164,9 +164,9 @@ Partial Public Class frmMain
                 Dim lsItemName As String
 
                 Dim rs明細 As FitsRS
-                While r程式別.EOF = False
-                    lsCode = r程式別("Code") & ""
-                    lsDscp = r程式別("Dscp") & ""
+                While r類別.EOF = False
+                    lsCode = r類別("Code") & ""
+                    lsDscp = r類別("Dscp") & ""
                     .AddRow(lsCode + vbTab + lsDscp)
                     li商品列 = .LastRow
                     ' 起始列 remembers the first category row, where the rate pass begins.
@@ -200,7 +200,7 @@ Partial Public Class frmMain
                         rs明細.MoveNext()
                     End While
                     .AddRow("")
-                    r程式別.MoveNext()
+                    r類別.MoveNext()
                 End While
 
                 Dim lrStore As FitsConnection
@@ -300,7 +300,7 @@ Partial Public Class frmMain
                     '去年同期
 
 
-NEXTSTORE:
+NextStore:
                 Next
 
                 If Me.chkPO.Checked = True Then
@@ -321,14 +321,13 @@ NEXTSTORE:
                     While rs明細.EOF = False
                         Dim lsItemName1 As String = rs明細("ItemName") & ""
                         Dim lsRefKPType As String = rs明細("KPType") & ""
-                        ' Despite its name, liSaleAmt1 holds the summed quantity.
-                        Dim liSaleAmt1 As Integer = ValFS(rs明細("SumQty") & "")
-                        Dim liSaleAmt2 As Integer = ValFS(rs明細("SumAmt") & "")
+                        Dim liPOQty As Integer = ValFS(rs明細("SumQty") & "")
+                        Dim liPOAmt As Integer = ValFS(rs明細("SumAmt") & "")
 
                         liFind = .FindRow(lsRefKPType + "%%" + lsItemName1, , "KEY")
                         If liFind > 0 Then
-                            Dim liSaleQty1 As Integer = ValFS(.Item(liFind, "SaleQty")) + liSaleAmt1
-                            Dim liAmt As Integer = ValFS(.Item(liFind, "SaleAmt")) + liSaleAmt2
+                            Dim liSaleQty1 As Integer = ValFS(.Item(liFind, "SaleQty")) + liPOQty
+                            Dim liAmt As Integer = ValFS(.Item(liFind, "SaleAmt")) + liPOAmt
                             .Item(liFind, "SaleQty") = liSaleQty1
                             .Item(liFind, "SaleAmt") = liAmt
                         End If
@@ -352,13 +351,13 @@ NEXTSTORE:
                     While rs明細.EOF = False
                         Dim lsItemName1 As String = rs明細("ItemName") & ""
                         Dim lsRefKPType As String = rs明細("KPType") & ""
-                        Dim liSaleAmt1 As Integer = ValFS(rs明細("SumQty") & "")
-                        Dim liSaleAmt2 As Integer = ValFS(rs明細("SumAmt") & "")
+                        Dim liPOQty As Integer = ValFS(rs明細("SumQty") & "")
+                        Dim liPOAmt As Integer = ValFS(rs明細("SumAmt") & "")
 
                         liFind = .FindRow(lsRefKPType + "%%" + lsItemName1, , "KEY")
                         If liFind > 0 Then
-                            Dim liSaleQty1 As Integer = ValFS(.Item(liFind, "LYSaleQty")) + liSaleAmt1
-                            Dim liAmt As Integer = ValFS(.Item(liFind, "LYSaleAmt")) + liSaleAmt2
+                            Dim liSaleQty1 As Integer = ValFS(.Item(liFind, "LYSaleQty")) + liPOQty
+                            Dim liAmt As Integer = ValFS(.Item(liFind, "LYSaleAmt")) + liPOAmt
                             .Item(liFind, "LYSaleQty") = liSaleQty1
                             .Item(liFind, "LYSaleAmt") = liAmt
                         End If
@@ -376,8 +375,8 @@ NEXTSTORE:
                     If li父列號 > 0 Then
                         For Each s欄 As String In refKPDesp
                             Dim li1 As Integer = ValFS(.Item(liUI, s欄))
-                            Dim li2_ As Integer = ValFS(.Item(li父列號, s欄))
-                            .Item(li父列號, s欄) = li2_ + li1
+                            Dim li2 As Integer = ValFS(.Item(li父列號, s欄))
+                            .Item(li父列號, s欄) = li2 + li1
                         Next
 
                         li合計金額 += ValFS(.Item(liUI, "SaleAmt"))
@@ -440,7 +439,7 @@ NEXTSTORE:
             End With
 
             Me.Cursor = Cursors.Arrow
-            lo暫存.ShowForm("")
+            loView.ShowForm("")
 
         End If
 
@@ -452,10 +451,10 @@ EndProc:
         Me.Cursor = Cursors.Arrow
         sender.visible = True
 
-        lo暫存.RPT.ColHidden("KPType") = False
-        lo暫存.RPT.ColHidden("KEY") = False
+        loView.RPT.ColHidden("KPType") = False
+        loView.RPT.ColHidden("KEY") = False
         Exit Sub
-ErrorHander:
+ErrorHandler:
         ErrorProc("cmdYNK08_Click")
         GoTo EndProc
         Resume Next

@@ -60,7 +60,7 @@ Partial Public Class frmMain
                     Rs = BHQ.cnt.Execute("", 0)
                     Do While Not Rs.EOF
                         Dim ItemCode As String = ""
-                        Dim RsItemCode As fitsRS
+                        Dim RsItemCode As FitsRS
 
                         ItemName = Rs("ItemName") & ""
                         Price = ValFS(Rs("Price") & "")
@@ -386,7 +386,7 @@ ErrHandle:
 
         Dim ar As List(Of xxCODE)
         ar = New List(Of xxCODE)
-        Dim DeptIn, DeptSQl As String
+        Dim DeptIn, DeptSQL As String
         DeptIn = ""
         Dim a() As String
         Dim DeptData As xxCODE
@@ -402,15 +402,15 @@ ErrHandle:
             ' Remark are left out of the report.
             a = Split(DeptData.Remark, "/")
 
-            DeptSQl = ""
+            DeptSQL = ""
             For i As Integer = 0 To UBound(a)
-                If DeptSQl <> "" Then DeptSQl &= ","
-                DeptSQl &= QuotStr(a(i), False)
+                If DeptSQL <> "" Then DeptSQL &= ","
+                DeptSQL &= QuotStr(a(i), False)
             Next
-            DeptData.Remark = DeptSQl
+            DeptData.Remark = DeptSQL
 
             If DeptIn <> "" Then DeptIn &= ","
-            DeptIn &= DeptSQl
+            DeptIn &= DeptSQL
             ar.Add(DeptData)
             rs.MoveNext()
         Loop
@@ -461,7 +461,7 @@ ErrHandle:
             Dim iRow As Integer = .LastRow + 1
             For iDept As Integer = 0 To ar.Count - 1
                 Dim Dscp As String = ar(iDept).Dscp
-                DeptSQl = ar(iDept).Remark
+                DeptSQL = ar(iDept).Remark
 
                 .AddRow(Dscp & vbTab & _T("數量", ""))
                 .RowData(.LastRow) = ar(iDept)
@@ -471,7 +471,7 @@ ErrHandle:
             Next
 
             Dim ColName As String
-            Dim cnt As FitsConnection
+            Dim cnStore As FitsConnection
             Dim Amt As Long
 
             For Col = 2 To .LastCol
@@ -480,16 +480,16 @@ ErrHandle:
 
                 ' A store whose connection cannot be obtained keeps blank cells and the report
                 ' goes on with the next column.
-                cnt = BHQ.GetStore(ColName, "", "")
-                If cnt Is Nothing Then Continue For
+                cnStore = BHQ.GetStore(ColName, "", "")
+                If cnStore Is Nothing Then Continue For
 
                 Amt = 0
-                cnt.SQL = "select sum(qty * price ) as SumAmt from orderi " & _
-                          " where opdate >= " & cnt.QuotDate(txtDateB.Text) & _
-                          "   and opdate <= " & cnt.QuotDate(txtDateE.Text) & _
+                cnStore.SQL = "select sum(qty * price ) as SumAmt from orderi " & _
+                          " where opdate >= " & cnStore.QuotDate(txtDateB.Text) & _
+                          "   and opdate <= " & cnStore.QuotDate(txtDateE.Text) & _
                           "   and refkptype in (" & DeptIn & ")"
 
-                rs = cnt.Execute("", 0)
+                rs = cnStore.Execute("", 0)
                 If rs.EOF Then
                     Amt = 0
                 Else
@@ -511,12 +511,12 @@ ErrHandle:
                 For iDept As Integer = iRow To .LastRow Step 4
                     RowDept = .RowData(iDept)
 
-                    cnt.SQL = "select itemname , sum(qty) as sumqty , sum(price * qty ) as sumamt from orderi " & _
-                              " where opdate >= " & cnt.QuotDate(txtDateB.Text) & _
-                              "   and opdate <= " & cnt.QuotDate(txtDateE.Text) & _
+                    cnStore.SQL = "select itemname , sum(qty) as sumqty , sum(price * qty ) as sumamt from orderi " & _
+                              " where opdate >= " & cnStore.QuotDate(txtDateB.Text) & _
+                              "   and opdate <= " & cnStore.QuotDate(txtDateE.Text) & _
                               "   and refkptype in ( " & RowDept.Remark & ") group by itemname "
 
-                    rs = cnt.Execute("", 0)
+                    rs = cnStore.Execute("", 0)
                     SumAmt = 0
                     SumCom = 0
                     SumQty = 0
@@ -527,8 +527,8 @@ ErrHandle:
                         cntCom = 0
                         ' Cost comes from matlist, matched by material name equal to the sold item
                         ' name. Items with no match count as zero cost.
-                        cnt.SQL = "select matprice from matlist where matname = " & QuotStr(ItemName, False)
-                        RsMatList = cnt.Execute("", 0)
+                        cnStore.SQL = "select matprice from matlist where matname = " & QuotStr(ItemName, False)
+                        RsMatList = cnStore.Execute("", 0)
                         If RsMatList.EOF Then
                             cntCom = 0
                         Else
@@ -560,18 +560,18 @@ ErrHandle:
 
                 Next
 
-                Dim TaxAmt As Decimal
+                Dim ComAmt As Decimal
                 ' Second pass, run only after every department block for this store is filled,
                 ' because SumComp is the store-wide cost total. It replaces each cost cell with
                 ' that department's share of the total. For example, 300 of 1200 gives
                 ' Int(300/1200*10000+0.5)/100 = 25, shown "25%". A zero total leaves the cells
                 ' blank.
                 For iDept As Integer = iRow To .LastRow Step 4
-                    TaxAmt = ValFS(.Item(iDept + 2, Col))
+                    ComAmt = ValFS(.Item(iDept + 2, Col))
                     If SumComp = 0 Then
                         .Item(iDept + 2, Col) = ""
                     Else
-                        .Item(iDept + 2, Col) = Int(TaxAmt / SumComp * 10000 + 0.5) / 100 & "%"
+                        .Item(iDept + 2, Col) = Int(ComAmt / SumComp * 10000 + 0.5) / 100 & "%"
                     End If
 
                 Next

@@ -37,8 +37,8 @@ Partial Public Class frmMain
             mDict = New Dictionary(Of String, Prod)
             Dim rs, rs1 As FitsRS
             Dim sTypeNo, sTypeName As String
-            Dim sb() As String
-            Dim arr As Prod
+            Dim sParts() As String
+            Dim p As Prod
             Dim sRemark As String
 
             ' Types are read in typeno order and items in itemno order, so the list keeps that
@@ -57,22 +57,22 @@ Partial Public Class frmMain
                 Do Until rs1.EOF
                     ' Appending "" turns a null remark into an empty string before it is split.
                     sRemark = rs1("Remark") & ""
-                    sb = Split(sRemark, "/")
+                    sParts = Split(sRemark, "/")
                     ' The remark needs at least three "/" parts. Part 1 is the code and part 2 is
                     ' the unit, so "x/A01/box" gives code A01 and unit box.
-                    If sb.Length >= 3 Then
-                        arr = New Prod
-                        arr.TypeName = sTypeName
-                        arr.ItemName = rs1("ItemName")
-                        arr.Unit = sb(2)
-                        arr.ItemCode = sb(1)
+                    If sParts.Length >= 3 Then
+                        p = New Prod
+                        p.TypeName = sTypeName
+                        p.ItemName = rs1("ItemName")
+                        p.Unit = sParts(2)
+                        p.ItemCode = sParts(1)
                         ' Items with an empty code are left out of the report.
-                        If arr.ItemCode = "" Then GoTo skip
+                        If p.ItemCode = "" Then GoTo skip
                         ' Item name is the key, so the first item with a name wins and later ones
                         ' are dropped.
-                        If mDict.ContainsKey(arr.ItemName) = False Then
-                            mList.Add(arr)
-                            mDict.Add(arr.ItemName, arr)
+                        If mDict.ContainsKey(p.ItemName) = False Then
+                            mList.Add(p)
+                            mDict.Add(p.ItemName, p)
                             ' Only the first product added under a type carries the type name.
                             ' Later rows show it blank.
                             sTypeName = ""
