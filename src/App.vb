@@ -23,9 +23,9 @@ Class App
         Get
             ' Expects the executable to be named after the assembly, with .exe, inside the startup
             ' folder.
-            Dim strPfad As String = Path & "\" & EXEName & ".exe"
-            Dim ii As New IO.FileInfo(strPfad)
-            Return Format(ii.LastWriteTime, "yyyy-MM-dd HH:mm:ss")
+            Dim strPath As String = Path & "\" & EXEName & ".exe"
+            Dim fi As New IO.FileInfo(strPath)
+            Return Format(fi.LastWriteTime, "yyyy-MM-dd HH:mm:ss")
         End Get
     End Property
     Public Shared ReadOnly Property PrevInstance() As Boolean

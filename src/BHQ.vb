@@ -54,7 +54,7 @@ Public Class BHQ
     ''' <summary>
     ''' Builds the store's connection string without opening it.
     ''' </summary>
-    Public Shared Function GetStoreStoreCntStr(psStoreID As String) As String
+    Public Shared Function GetStoreCntStr(psStoreID As String) As String
         If _storeCntStr = "" OrElse psStoreID = "" OrElse _cnt Is Nothing Then Return Nothing
 
         Dim s1 As String, sDBName As String, rs As FitsRS

@@ -205,7 +205,7 @@ L1:     Call ErrorProc("ShowMsg")
         If Me.IsHandleCreated Then Me.DestroyHandle()
     End Sub
 
-    Private Sub fmMsg_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Load
+    Private Sub frmMsg_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Load
         On Error Resume Next
         Me.TopMost = True
     End Sub

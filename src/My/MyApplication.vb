@@ -130,9 +130,9 @@ Partial Friend Class MyApplication
     Public Sub ConnectBHQ(psCntString As String)
         ' End stops the process at once. Open has already shown the error.
         If BHQ.Open(psCntString) = False Then End
-        Dim sEnd As String = getIni("RemoteMode").ToUpper
+        Dim sRemoteMode As String = getIni("RemoteMode").ToUpper
 
-        If sEnd = "Y" Then
+        If sRemoteMode = "Y" Then
             Dim sPWD As String, s1 As String
             sPWD = BHQ.cnt.Param("BI3PWD")
 
