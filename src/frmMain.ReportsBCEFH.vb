@@ -300,13 +300,13 @@ Partial Public Class frmMain
             If col Mod 2 = 0 Then
                 ' The total row must already hold each count column's sum, because every band's
                 ' share is divided by the total in column col - 1.
-                iAGR = CInt(Val(xRPT.Item(xRPT.LastRow, col - 1)))
+                iAGR = Val(xRPT.Item(xRPT.LastRow, col - 1))
                 For row = iBRow To xRPT.LastRow - 1
                     dRate = 0
                     ' A day with no bills has a zero total, so every band shows 0.00% rather than
                     ' dividing by zero.
                     If iAGR <> 0 Then
-                        iCount2 = CInt(Val(xRPT.Item(row, col - 1)))
+                        iCount2 = Val(xRPT.Item(row, col - 1))
                         If iCount2 = 0 Then
                             xRPT.Item(row, col) = "0.00%"
                         Else

@@ -140,9 +140,9 @@ Partial Public Class frmMain
                         .Item(liRow, "TotalQty") = liColQ + liQty
                         .Item(liRow, "TotalAmt") = liColA + liAmt
                     Next
-                    Dim lnA As Long = Convert.ToInt64(.SumColumn(iCol, liRow3, .LastRow - 1))
+                    Dim lnA As Long = .SumColumn(iCol, liRow3, .LastRow - 1)
                     .Item(.LastRow, iCol) = lnA
-                    lnA = Convert.ToInt64(.SumColumn(iCol + 1, liRow3, .LastRow - 1))
+                    lnA = .SumColumn(iCol + 1, liRow3, .LastRow - 1)
                     .Item(.LastRow, iCol + 1) = lnA
                 End If
             Next
@@ -294,9 +294,9 @@ Partial Public Class frmMain
                         End If
                         rs1.movenext()
                     End While
-                    nRowQ = Convert.ToInt64(.SumColumn(iCol, liRow2, .LastRow - 1))
+                    nRowQ = .SumColumn(iCol, liRow2, .LastRow - 1)
                     .Item(.LastRow, iCol) = nRowQ
-                    nRowA = Convert.ToInt64(.SumColumn(iCol + 1, liRow2, .LastRow - 1))
+                    nRowA = .SumColumn(iCol + 1, liRow2, .LastRow - 1)
                     .Item(.LastRow, iCol + 1) = nRowA
                     ' Each store's connection is closed before the next store is opened.
                     cntS.Close()
@@ -434,9 +434,9 @@ L1:
                             End If
                             rs2.movenext()
                         End While
-                        nRowQ = Convert.ToInt64(.SumColumn(iCol, liRow2, .LastRow - 1))
+                        nRowQ = .SumColumn(iCol, liRow2, .LastRow - 1)
                         .Item(.LastRow, iCol) = nRowQ
-                        nRowA = Convert.ToInt64(.SumColumn(iCol + 1, liRow2, .LastRow - 1))
+                        nRowA = .SumColumn(iCol + 1, liRow2, .LastRow - 1)
                         .Item(.LastRow, iCol + 1) = nRowA
                     End If
                 Next

@@ -193,10 +193,10 @@ Partial Public Class frmMain
 
                     Next
                     '加總
-                    lSum = Convert.ToInt64(.SumColumn(iCol, iLastRowB, .LastRow - 1))
+                    lSum = .SumColumn(iCol, iLastRowB, .LastRow - 1)
                     .Item(.LastRow, iCol) = lSum
 
-                    lSum = Convert.ToInt64(.SumColumn(iCol + 1, iLastRowB, .LastRow - 1))
+                    lSum = .SumColumn(iCol + 1, iLastRowB, .LastRow - 1)
                     .Item(.LastRow, iCol + 1) = lSum
                 End If
 
@@ -277,7 +277,7 @@ Partial Public Class frmMain
 
 
         If Me.CheckForm(False) = False Then Exit Sub
-        sPrintTitle = Microsoft.VisualBasic.Left(TryCast(sender, Windows.Forms.Button).Text, cmdPrint_N.Text.Length - 3)
+        sPrintTitle = Microsoft.VisualBasic.Left(cmdPrint_N.Text, cmdPrint_N.Text.Length - 3)
         Dim oFormView As New frmView
 
 

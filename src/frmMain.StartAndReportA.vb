@@ -124,7 +124,7 @@ Partial Public Class frmMain
         ' NDPages is a comma-separated list of tab indexes to hide.
         If str_NDPages <> "" Then
             For Each ss1 As String In Split(str_NDPages, ",")
-                Dim i_tab_index As Integer = Convert.ToInt32(ValFS(ss1))
+                Dim i_tab_index As Integer = ValFS(ss1)
                 tabPages.TabPages(i_tab_index).TabVisible = False
             Next
         End If

@@ -407,7 +407,7 @@ NextStore:
                         ' This is a percentage rounded to two decimals. For example, 1234 of 5000
                         ' gives 1234*10000/5000 = 2468, then 2468/100 = 24.68%. A zero total shows
                         ' "0%" instead of dividing.
-                        .Item(liUI, "SaleRate") = Int(CDbl(li銷售額 * 10000) / CDbl(li父合計) + 0.5) / 100 & "%"
+                        .Item(liUI, "SaleRate") = Int(li銷售額 * 10000 / li父合計 + 0.5) / 100 & "%"
                     Else
                         .Item(liUI, "SaleRate") = "0%"
                     End If
@@ -417,14 +417,14 @@ NextStore:
                     li父合計 = ValFS(.Item(liUI, "SaleAmt"))
                     li銷售額 = ValFS(.Item(liUI, "TAmt"))
                     If li父合計 <> 0 Then
-                        .Item(liUI, "TRate") = Int(CDbl(li銷售額 * 10000) / CDbl(li父合計) + 0.5) / 100 & "%"
+                        .Item(liUI, "TRate") = Int(li銷售額 * 10000 / li父合計 + 0.5) / 100 & "%"
                     Else
                         .Item(liUI, "TRate") = "0%"
                     End If
 
                     li銷售額 = ValFS(.Item(liUI, "ODAmt"))
                     If li父合計 <> 0 Then
-                        .Item(liUI, "ODRate") = Int(CDbl(li銷售額 * 10000) / CDbl(li父合計) + 0.5) / 100 & "%"
+                        .Item(liUI, "ODRate") = Int(li銷售額 * 10000 / li父合計 + 0.5) / 100 & "%"
                     Else
                         .Item(liUI, "ODRate") = "0%"
                     End If
