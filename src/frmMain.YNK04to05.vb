@@ -4,7 +4,6 @@ Option Explicit On
 Partial Public Class frmMain
 #Region "po "
 	Private Sub cmdYNK04_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdYNK04.Click
-		'work=A04
 		'訂貨資料查詢
 		On Error GoTo ehCmd
 		Me.Cursor = Cursors.WaitCursor
@@ -146,7 +145,6 @@ ehCmd:
 	End Sub
 
 	Private Sub cmdYNK05_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdYNK05.Click
-		'work = A05
 		'訂貨資料明細查詢
 		On Error GoTo ehCmd
 		Me.Cursor = Cursors.WaitCursor
