@@ -387,12 +387,12 @@ Partial Public Class frmMain
                         ' its four blanks. Column icol + 1 holds quantity and icol + 2 holds
                         ' amount; each total goes back to the column it summed.
                         For i1 = 1 To 5
-                            iSubTotalSales = iSubTotalSales + Val(.Item(irow - i1, icol + 1))
-                            iSubTotalQty = iSubTotalQty + Val(.Item(irow - i1, icol + 2))
+                            iSubTotalQty = iSubTotalQty + Val(.Item(irow - i1, icol + 1))
+                            iSubTotalSales = iSubTotalSales + Val(.Item(irow - i1, icol + 2))
                         Next
 
-                        .Item(irow, icol + 1) = iSubTotalSales
-                        .Item(irow, icol + 2) = iSubTotalQty
+                        .Item(irow, icol + 1) = iSubTotalQty
+                        .Item(irow, icol + 2) = iSubTotalSales
                     Else
                         If sProdName = "" Then
                             GoTo NEXT_ROW
