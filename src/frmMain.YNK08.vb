@@ -53,22 +53,22 @@ Partial Public Class frmMain
 
             Dim 店代號清單 As List(Of String) = New List(Of String)
 
-            Dim liOrde As Integer
+            Dim liRow As Integer
             Dim liUI As Integer
-            For liOrde = 1 To mfgStore.LastRow
+            For liRow = 1 To mfgStore.LastRow
                 ' A row is taken when its RowData is "S" or when select-all is checked. Row 0 is
                 ' never read.
-                If mfgStore.RowData(liOrde) = "S" OrElse chkSelectALL.Checked = True Then
+                If mfgStore.RowData(liRow) = "S" OrElse chkSelectALL.Checked = True Then
                     ' Column 0 values go, quoted and comma-joined, into the head-office pre-order
                     ' query. Column 1 values are used to open each store's own connection.
-                    store = Me.mfgStore.Item(liOrde, 0)
+                    store = Me.mfgStore.Item(liRow, 0)
                     If stores <> "" Then
                         stores += ","
                     End If
                     stores += QuotStr(store)
-                    店代號清單.Add(Me.mfgStore.Item(liOrde, 1))
+                    店代號清單.Add(Me.mfgStore.Item(liRow, 1))
                 End If
-            Next liOrde
+            Next liRow
 
             If stores = "" Then
                 frmMsg.ShowMsg(_T("請選擇要查詢的分店"))
